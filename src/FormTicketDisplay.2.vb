@@ -1,0 +1,4 @@
+Partial Public Class FormTicketDisplay
+    Inherits System.Windows.Forms.Form
+
+End Class
