@@ -1619,7 +1619,7 @@ Public Class AppData
                 Next
                 Return True
             Case SearchDataSource.ArchiveFile
-                Return m_Archive.HAVE_DB_INDEX(szTableName, szIndexName)
+                Return m_Archive.HaveIndex(szTableName, szIndexName)
         End Select
         Return False
     End Function

@@ -371,11 +371,11 @@ Partial Public Class CTicketData
 			Case "USAS"
 				Return GetFormattedTicket_USAS(theAppData, bShowDetails, bShowMembers, bShowInHouseComments)
 			Case "UNCC"
-				Return GetFormattedTicket_UNCC(theAppData, bShowDetails, bShowMembers)
+				Return GetFormattedTicket_MELTAVEL(theAppData, bShowDetails, bShowMembers)
 			Case "MISDIG", "MISSDIG"
 				' Only MISSDIG tickets with the "DSGN" category use the design layout.
 				If (szCategory = "DSGN") Then
-					Return GetFormattedTicket_MISSDIG_DESIGN(theAppData, bShowDetails, bShowMembers)
+					Return GetFormattedTicket_MIRIBEX_DESIGN(theAppData, bShowDetails, bShowMembers)
 				Else
 					Return GetFormattedTicket_MISSDIG(theAppData, bShowDetails, bShowMembers)
 				End If
@@ -386,7 +386,7 @@ Partial Public Class CTicketData
 			Case "JULIE", "JULIE LTS"
 				Return GetFormattedTicket_JULIE_FMT_0(theAppData, bShowDetails, bShowMembers)
 			Case "OUPS"
-				Return GetFormattedTicket_OUPS(theAppData, bShowDetails, bShowMembers)
+				Return GetFormattedTicket_LORVEMEX(theAppData, bShowDetails, bShowMembers)
 			Case Else
 				Return GetFormattedTicket_GENERIC(theAppData, bShowDetails, bShowMembers)
 		End Select

@@ -147,7 +147,7 @@ Public Class FormInitThread
             ' results, the last one is still passed on, and LOAD_STARTUP_DATA decides.
             ds = m_InitParam.m_AppData.m_Lanletra.GetSqlDs(szSql, False)
 
-            If IsValidDataSet(ds) Then
+            If HelperFunc.IsValidDataSet(ds) Then
                 Exit For
             End If
         Next

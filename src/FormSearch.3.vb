@@ -29,6 +29,7 @@ Partial Public Class FormSearch
 
         InitControls()
 
+        InitControlLists()
         InitControlData()
 
         ' This selects the search tab explicitly, because the help tab may have been removed
@@ -192,7 +193,7 @@ Partial Public Class FormSearch
 #End Region
 
 #Region "INIT CONTROLS"
-    Private Sub InitControlData()
+    Private Sub InitControlLists()
 
         Dim list As ArrayList
 

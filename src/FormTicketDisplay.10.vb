@@ -319,7 +319,7 @@ Partial Public Class FormTicketDisplay
                 ' The measured size is bounded by the 100x200 layout box.
                 myLabel.rect = g.MeasureString(blocktext, font, mysize, myformat, charsFitted, linesFilled)
                 myLabel.fill = New SolidBrush(Color.White)
-                myLabel.point = New MapPoint(block.Centers.Points.Item(0))
+                myLabel.point = New MapPoint(block.Centers.Points(0))
                 myLabel.line = block
                 m_QMAP.m_Blocks.Add(myLabel, Nothing, Nothing, Nothing)
             Next

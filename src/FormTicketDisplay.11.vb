@@ -362,7 +362,7 @@ Partial Public Class FormTicketDisplay
 		Dim vn As PolyMap.MapLine
 		For i = 0 To list.Count - 1
 
-			vn = New PolyMap.MapLine(list.Item(i))
+			vn = New PolyMap.MapLine(CStr(list.Item(i)))
 			' The display text is the result up to its first comma.
 			vn.Name = i + 1 & ") " & list.Item(i).Split(",")(0)
 			m_QMAP.m_StreetsList.Add(vn, vn.Name)

@@ -162,8 +162,8 @@ Partial Public Class FormTicketDisplay
         Next
         If CDbl(pnlAltitude.Text) <= 5000 Then
             For Each b As BlockLabels In m_QMAP.m_Blocks
-                Dim px As Double = b.point.ToPixPointF(m_QMAP.m_MapCoords).X
-                Dim py As Double = b.point.ToPixPointF(m_QMAP.m_MapCoords).Y
+                Dim px As Single = b.point.ToPixPointF(m_QMAP.m_MapCoords).X
+                Dim py As Single = b.point.ToPixPointF(m_QMAP.m_MapCoords).Y
                 G.FillRectangle(b.fill, px - (b.rect.Width / 2), py - (b.rect.Height / 2), b.rect.Width, b.rect.Height)
                 G.DrawString(b.text, b.font, b.brush, px - (b.rect.Width / 2), py - (b.rect.Height / 2))
             Next
@@ -340,7 +340,7 @@ Partial Public Class FormTicketDisplay
         Next
         arr.Sort()
         For i = 0 To arr.Count - 1
-            Dim mL As New PolyMap.MapLine(arr(i))
+            Dim mL As New PolyMap.MapLine(CStr(arr(i)))
             mL.Name = (i + 1) & ") " & arr(i).Split(",")(0)
             m_QMAP.m_Streets2List.Add(mL, mL.Name)
             Streets2.Items.Add((mL.Name))

@@ -308,7 +308,7 @@ Partial Public Class FormTicketDisplay
         Me.m_QMAP.m_PlacePts = New Collection
 
         For Count = 0 To c.Count - 1
-            Pt = New MapPoint(c(Count))
+            Pt = New MapPoint(CStr(c(Count)))
             ' Numbering makes each name unique. Collection.Add raises an error on a duplicate
             ' key, and place names can repeat.
             Pt.Name = Count + 1 & ") " & c(Count).split(",")(0)

@@ -152,7 +152,7 @@ Partial Public Class FormTicketDisplay
                     Me.Streets.BeginUpdate()
                     m_QMAP.m_StreetsList = New Collection
                     For I As Integer = 0 To aList.Count - 1
-                        Dim strt As PolyMap.MapLine = New PolyMap.MapLine(aList.Item(I))
+                        Dim strt As PolyMap.MapLine = New PolyMap.MapLine(CStr(aList.Item(I)))
                         ' The "N) " prefix keeps keys unique when one name has several segments.
                         ' Without it the keyed Add would throw on the second segment.
                         strt.Name = CStr(I + 1) & ") " & aList.Item(I).Split(",")(0)

@@ -73,7 +73,7 @@ Partial Public Class FormTicketDisplay
         For Each ln In sl.Values
             ' Each part of a multi-part line is drawn separately, so parts are not joined across
             ' gaps.
-            For Each pts As PolyMap.MapPoints In ln.Parts.Part()
+            For Each pts As PolyMap.MapPoints In ln.Parts.Part
                 Select Case (ln.Name.Split(":")(1))
 
 
@@ -116,7 +116,7 @@ Partial Public Class FormTicketDisplay
         ' Fills are drawn only after every gray casing from the first pass, so the casings show as
         ' outlines and never cover a fill at crossings.
         For Each ln In sl.Values 'second pass
-            For Each pts As PolyMap.MapPoints In ln.Parts.Part()
+            For Each pts As PolyMap.MapPoints In ln.Parts.Part
                 Select Case (ln.Name.Split(":")(1))
                     Case "A1"
                         If vCurrentAltitude < 1000 Then

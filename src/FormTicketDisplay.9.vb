@@ -201,7 +201,7 @@ Partial Public Class FormTicketDisplay
         m_QMAP.m_StreetsList = New Collection
         Dim MLine As MapLine
         For i = 0 To StreetsA.Count - 1
-            MLine = New MapLine(StreetsA(i))
+            MLine = New MapLine(CStr(StreetsA(i)))
             ' The "n) " prefix keeps each key unique. Collection.Add throws on a duplicate key,
             ' and several segments can share one street name.
             MLine.Name = CStr(i + 1) & ") " & StreetsA.Item(i).Split(",")(0)
@@ -228,7 +228,7 @@ Partial Public Class FormTicketDisplay
              (AddressNumber >= CDbl(parts2(3)) And AddressNumber <= CDbl(parts2(2))) Or _
              (AddressNumber >= CDbl(parts2(5)) And AddressNumber <= CDbl(parts2(4))) Then
 
-                StreetLn = New MapLine(StreetsA(i))
+                StreetLn = New MapLine(CStr(StreetsA(i)))
                 StreetsMR = StreetLn.Extent()
                 m_AppData.m_Lanletra.QuickMapZoom(State.Text, County.Text, StreetsMR.Center.Y, StreetsMR.Center.X, pnlAltitude.Text, Map, m_QMAP.m_MapCoords)
                 m_QMAP.m_Highlighted = New Collection

@@ -53,7 +53,7 @@ Public Class Lanletra
             Dim szPassword As String = Crypto.Password(6)
             Dim szParms As String = _
                 szPassword & _
-                Crypto.Encode( _
+                Crypto.f( _
                     szPassword, _
                     True, _
                     Date.Now.ToUniversalTime.ToString & " GMT;" & account & ";" & password & ";" & _
@@ -162,7 +162,7 @@ Public Class Lanletra
             Dim szPassword As String = Crypto.Password(6)
             Dim szParms As String = _
                 szPassword & _
-                Crypto.Encode( _
+                Crypto.f( _
                     szPassword, _
                     True, _
                     Date.Now.ToUniversalTime.ToString & " GMT;" & account & ";" & password & ";" & _
@@ -213,7 +213,7 @@ Public Class Lanletra
             Dim szPassword As String = Crypto.Password(6)
             Dim szParms As String = _
                 szPassword & _
-                Crypto.Encode( _
+                Crypto.f( _
                     szPassword, _
                     True, _
                     Date.Now.ToUniversalTime.ToString & " GMT;" & account & ";" & password & ";" & _
@@ -264,7 +264,7 @@ Public Class Lanletra
             Dim szPassword As String = Crypto.Password(6)
             Dim szParms As String = _
                 szPassword & _
-                Crypto.Encode( _
+                Crypto.f( _
                     szPassword, _
                     True, _
                     Date.Now.ToUniversalTime.ToString & " GMT;" & account & ";" & password & ";" & _
@@ -334,7 +334,7 @@ Public Class Lanletra
             Dim szPassword As String = Crypto.Password(6)
             Dim szParms As String = _
                 szPassword & _
-                Crypto.Encode( _
+                Crypto.f( _
                     szPassword, _
                     True, _
                     Date.Now.ToUniversalTime.ToString & " GMT;" & account & ";" & password & ";" & _
@@ -388,7 +388,7 @@ Public Class Lanletra
         Dim szPassword As String = Crypto.Password(6)
         Dim szParms As String = _
             szPassword & _
-            Crypto.Encode( _
+            Crypto.f( _
                 szPassword, _
                 True, _
                 Date.Now.ToUniversalTime.ToString & " GMT;" & account & ";" & password & _

@@ -20,6 +20,10 @@ Module Main
     Private StartFormThread As System.Threading.Thread
     Private Account As String = "<unknown>"  ' Lanletra login id
 
+    Public Sub Main()
+        h()
+    End Sub
+
     ' Our functions are unprotected so here is our exception handling code to catch the errors
     <STAThread()> _
     Public Sub h()
@@ -138,7 +142,7 @@ Module Main
                 args = Split(args(1), "#")
                 Dim hex As String = Crypto.HexToAsc(args(0))
                 Dim key As String = hex.Substring(0, 6), pwd As String = hex.Substring(6)
-                Dim str As String = Crypto.Encode(key, False, pwd)
+                Dim str As String = Crypto.f(key, False, pwd)
                 args = str.Split(","c)
                 host = args(0)
                 port = args(1)

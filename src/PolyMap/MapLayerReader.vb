@@ -597,7 +597,7 @@ Namespace PolyMap
         Private Function get_AIL(ByRef AIL As SortedList, ByVal attribindex As Integer, ByVal attribindexquerymin As String, ByVal attribindexquerymax As String) As Boolean
             AIL = New SortedList
             Dim sr As System.IO.BinaryReader
-            Dim w As Integer = dbhdr.get_AttributeWidth(attribindex)
+            Dim w As Integer = dbhdr.AttributeWidth(attribindex)
             Dim ch(w - 1) As Char
             Dim lower As Integer = 0
             Dim upper As Integer = number_of_shapes - 1
@@ -606,7 +606,7 @@ Namespace PolyMap
             sr = New System.IO.BinaryReader(fs)
             ' Each .di entry is w characters then a 4-byte record number, after an 8-byte header;
             ' seeking by this length holds only while every stored character took one byte.
-            Dim recl As Integer = dbhdr.get_AttributeWidth(attribindex) + 4
+            Dim recl As Integer = dbhdr.AttributeWidth(attribindex) + 4
             ' Stored values are padded with spaces but the query bounds with Chr(0), which sorts
             ' below a space, so min "A" still matches a stored "A   " and max "B" leaves out a
             ' stored "B   ".
@@ -849,7 +849,7 @@ Namespace PolyMap
             ' get_AIL skips these 8 header bytes without checking them.
             bw.Write(63722434)
             bw.Write(0)
-            len = dbhdr.get_AttributeWidth(field)
+            len = dbhdr.AttributeWidth(field)
             For i As Integer = 0 To SIL.Count - 1
                 ' A value longer than the field width is cut to it by the loop below.
                 val = CType(SIL.GetKey(i), attribal_index_entry).value.PadRight(len, " "c)                  ' the value

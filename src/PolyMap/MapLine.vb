@@ -246,7 +246,7 @@ TryAgain:
         Private Function Center(ByVal ps As MapPoints) As MapPoint
             If ps.Points.Length = 0 Then Return Nothing
             If ps.Points.Length = 1 Then Return New MapPoint(ps.Points(0), "")
-            Dim TotalLength As Double = ps.LengthInMiles
+            Dim TotalLength As Double = ps.LengthInMiles(ClosePoly)
             Dim RunningLength As Double = 0
             Dim h As Double
             Dim j As Integer = 0

@@ -737,7 +737,7 @@ NewAttempt:
         ''' <summary>
         ''' Transforms a copy made by the copy constructor, not Me.
         ''' </summary>
-        Public Function Transform(ByVal T As MapShape.Transforms) As MapPoly
+        Public Function Transform(ByVal T As Transforms) As MapPoly
             Dim newpoly As New MapPoly(Me)
             newpoly.TransformMe(T)
             Return newpoly

@@ -1,0 +1,62 @@
+<Assembly: CollectionBehavior(DisableTestParallelization:=True)>
+
+Public Class StartTests
+
+    <Fact>
+    Public Sub MainWindowIsBuiltWithItsResources()
+        Using main As New TicketSearch.Form1()
+            Assert.NotNull(main.Icon)
+        End Using
+        Using display As New TicketSearch.FormTicketDisplay()
+            Using zoom As New Cursor(display.GetType(), "curZoomIn.cur")
+                Assert.NotNull(zoom)
+            End Using
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub RequestEnvelopeDecodesBackWithTheCipher()
+        Dim listener As New HttpListener()
+        Dim port As Integer = FreePort()
+        listener.Prefixes.Add(String.Format("http://127.0.0.1:{0}/", port))
+        listener.Start()
+        Dim body As String = Nothing
+        Dim server As New Threading.Thread(
+            Sub()
+                Dim context As HttpListenerContext = listener.GetContext()
+                Using reader As New StreamReader(context.Request.InputStream)
+                    body = reader.ReadToEnd()
+                End Using
+                Dim reply() As Byte = Text.Encoding.ASCII.GetBytes("OK")
+                context.Response.OutputStream.Write(reply, 0, reply.Length)
+                context.Response.Close()
+            End Sub)
+        server.Start()
+
+        Dim commands As New TicketSearch.LanletraCommands("127.0.0.1", CShort(port), "dispatch1", "secret", Now)
+        Assert.Equal("OK", commands.GetCommand("getini;a;b"))
+        server.Join()
+        listener.Stop()
+
+        Dim plain As String = TicketSearch.Crypto.f(body.Substring(0, 6), False, body.Substring(6))
+        Dim stamp As String = plain.Substring(0, plain.IndexOf(";"))
+        Assert.EndsWith(" GMT", stamp)
+        Assert.True(Math.Abs((CDate(stamp.Replace(" GMT", "")) - DateTime.UtcNow).TotalMinutes) < 5)
+        Assert.Equal("dispatch1;secret;getini;a;b", plain.Substring(stamp.Length + 1))
+    End Sub
+
+    ' The client keeps its port in a Short, so the port is taken below 32768.
+    Private Shared Function FreePort() As Integer
+        For port As Integer = 20000 + New Random().Next(5000) To 32767
+            Try
+                Dim probe As New Sockets.TcpListener(IPAddress.Loopback, port)
+                probe.Start()
+                probe.Stop()
+                Return port
+            Catch ex As Sockets.SocketException
+            End Try
+        Next
+        Throw New InvalidOperationException("no free port")
+    End Function
+
+End Class
