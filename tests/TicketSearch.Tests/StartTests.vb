@@ -17,7 +17,7 @@ Public Class StartTests
     <Fact>
     Public Sub RequestEnvelopeDecodesBackWithTheCipher()
         Dim listener As New HttpListener()
-        Dim port As Integer = FreePort()
+        Dim port As Integer = StandIn.FreePort()
         listener.Prefixes.Add(String.Format("http://127.0.0.1:{0}/", port))
         listener.Start()
         Dim body As String = Nothing
@@ -44,19 +44,5 @@ Public Class StartTests
         Assert.True(Math.Abs((CDate(stamp.Replace(" GMT", "")) - DateTime.UtcNow).TotalMinutes) < 5)
         Assert.Equal("dispatch1;secret;getini;a;b", plain.Substring(stamp.Length + 1))
     End Sub
-
-    ' The client keeps its port in a Short, so the port is taken below 32768.
-    Private Shared Function FreePort() As Integer
-        For port As Integer = 20000 + New Random().Next(5000) To 32767
-            Try
-                Dim probe As New Sockets.TcpListener(IPAddress.Loopback, port)
-                probe.Start()
-                probe.Stop()
-                Return port
-            Catch ex As Sockets.SocketException
-            End Try
-        Next
-        Throw New InvalidOperationException("no free port")
-    End Function
 
 End Class

@@ -1,0 +1,192 @@
+' Stand-in for the center's application server and the SQL Server behind it, which can't be had
+' here. It answers the client's HTTP protocol on 127.0.0.1: the /Parsley clock, the encrypted
+' commands on /LanletraRequest (getver, GetIni, time, sqlds, sqlbulk) and the crash reports, and
+' runs the client's T-SQL on an in-memory SQLite database made from seed.sql (see TSql.vb).
+Imports System.Net
+Imports System.Reflection
+Imports System.Threading
+Imports Mono.Data.Sqlite
+
+Public Class Server
+    Private m_Listener As New HttpListener()
+    Private m_Db As SqliteConnection
+    Private m_ExePath As String
+    Private m_Settings As String
+    Private m_Thread As Thread
+
+    ' port: where to listen; exePath: the TicketSearch.exe whose version getver answers and
+    ' which is served for download; center: the center name to report, or Nothing for the one
+    ' in settings.ini.
+    Public Sub New(ByVal port As Integer, ByVal exePath As String, ByVal center As String)
+        Dim folder As String = Path.GetDirectoryName(New Uri(GetType(Server).Assembly.CodeBase).LocalPath)
+        m_ExePath = Path.GetFullPath(exePath)
+        m_Settings = File.ReadAllText(Path.Combine(folder, "settings.ini"))
+        If Not String.IsNullOrEmpty(center) Then
+            m_Settings = Regex.Replace(m_Settings, "(?m)^center=.*$", "center=" & center)
+        End If
+        m_Db = New SqliteConnection("Data Source=:memory:")
+        m_Db.Open()
+        Using command As New SqliteCommand(File.ReadAllText(Path.Combine(folder, "seed.sql")), m_Db)
+            command.ExecuteNonQuery()
+        End Using
+        m_Listener.Prefixes.Add(String.Format("http://127.0.0.1:{0}/", port))
+    End Sub
+
+    Public Sub Start()
+        m_Listener.Start()
+        m_Thread = New Thread(AddressOf Serve)
+        m_Thread.IsBackground = True
+        m_Thread.Start()
+    End Sub
+
+    Public Sub [Stop]()
+        m_Listener.Close()
+        m_Thread.Join()
+        m_Db.Close()
+    End Sub
+
+    ' One request at a time, so the database connection is never shared between threads.
+    Private Sub Serve()
+        Do
+            Dim context As HttpListenerContext
+            Try
+                context = m_Listener.GetContext()
+            Catch ex As Exception
+                Exit Do
+            End Try
+            Try
+                Handle(context)
+            Catch ex As Exception
+                Reply(context, "ERR - " & ex.Message)
+            End Try
+        Loop
+    End Sub
+
+    Private Sub Handle(ByVal context As HttpListenerContext)
+        Dim request As HttpListenerRequest = context.Request
+        Dim urlPath As String = request.Url.AbsolutePath
+        Dim body As String = ""
+        If request.HasEntityBody Then
+            Using reader As New StreamReader(request.InputStream, Encoding.ASCII)
+                body = reader.ReadToEnd()
+            End Using
+        End If
+
+        If request.HttpMethod = "GET" AndAlso urlPath.ToLower() = "/parsley" Then
+            Reply(context, Now.ToString("yyyy-MM-dd HH:mm:ss"))
+        ElseIf request.HttpMethod = "GET" AndAlso urlPath.EndsWith("/" & Path.GetFileName(m_ExePath), StringComparison.OrdinalIgnoreCase) Then
+            Reply(context, File.ReadAllBytes(m_ExePath))
+        ElseIf request.HttpMethod = "POST" AndAlso urlPath = "/LanletraRequest" Then
+            Reply(context, Command(body))
+        ElseIf request.HttpMethod = "POST" AndAlso urlPath.ToLower() = "/newtinweb/errorreport.nas" Then
+            Execute("INSERT INTO error_reports (received, message) VALUES (datetime('now', 'localtime'), @p0)",
+                    New String() {Web.HttpUtility.ParseQueryString(body)("msg")})
+            Reply(context, "ok")
+        Else
+            context.Response.StatusCode = 404
+            Reply(context, "ERR - Not found: " & urlPath)
+        End If
+    End Sub
+
+    Private Shared Sub Reply(ByVal context As HttpListenerContext, ByVal text As String)
+        Reply(context, Encoding.ASCII.GetBytes(text))
+    End Sub
+
+    Private Shared Sub Reply(ByVal context As HttpListenerContext, ByVal bytes() As Byte)
+        context.Response.ContentLength64 = bytes.Length
+        context.Response.OutputStream.Write(bytes, 0, bytes.Length)
+        context.Response.Close()
+    End Sub
+
+    ' The body is a 6-character key and Crypto.f(key, True, "<time> GMT;account;password;command[;argument]").
+    Public Function Command(ByVal body As String) As String
+        If body.Length < 6 Then Return "ERR - Malformed request"
+        Dim fields() As String = Crypto.f(body.Substring(0, 6), False, body.Substring(6)).Split(New Char() {";"c}, 5)
+        If fields.Length < 4 Then Return "ERR - Malformed request"
+        If Not LoggedIn(fields(1), fields(2)) Then Return "ERR - Invalid account or password"
+        Dim argument As String = If(fields.Length > 4, fields(4), "")
+        Select Case fields(3).ToLower()
+            Case "getver"
+                Return AssemblyName.GetAssemblyName(m_ExePath).Version.ToString()
+            Case "getini"
+                Return m_Settings
+            Case "time"
+                Return Now.ToString("yyyy-MM-dd HH:mm:ss")
+            Case "sqlds", "sqlbulk"
+                Return Query(argument)
+            Case Else
+                Return "ERR - Unknown command: " & fields(3)
+        End Select
+    End Function
+
+    Private Function LoggedIn(ByVal account As String, ByVal password As String) As Boolean
+        Dim users As DataTable = Run("SELECT account FROM Users WHERE account = @p0 AND password = @p1", New String() {account, password})
+        Return users.Rows.Count = 1
+    End Function
+
+    ' One DataTable per statement that gives a result, in order, written with its schema.
+    Private Function Query(ByVal batch As String) As String
+        Dim ds As New DataSet()
+        Try
+            For Each statement As String In TSql.Split(batch)
+                Dim table As DataTable
+                If statement.StartsWith("EXEC ", StringComparison.OrdinalIgnoreCase) Then
+                    table = Procedure(statement)
+                Else
+                    table = Run(TSql.Rewrite(statement), New String() {})
+                End If
+                If table IsNot Nothing AndAlso table.Columns.Count > 0 Then
+                    table.TableName = "Table" & ds.Tables.Count
+                    ds.Tables.Add(table)
+                End If
+            Next
+        Catch ex As Exception
+            Return "ERR - " & ex.Message
+        End Try
+        Dim output As New MemoryStream()
+        Using writer As Xml.XmlWriter = Xml.XmlWriter.Create(output, New Xml.XmlWriterSettings With {.Encoding = Encoding.ASCII})
+            ds.WriteXml(writer, XmlWriteMode.WriteSchema)
+        End Using
+        Return Encoding.ASCII.GetString(output.ToArray())
+    End Function
+
+    ' The stored procedures the client calls, with their quoted arguments.
+    Private Function Procedure(ByVal statement As String) As DataTable
+        Dim name As String = Regex.Match(statement, "^EXEC\s+(\w+)", RegexOptions.IgnoreCase).Groups(1).Value
+        Dim args As New List(Of String)
+        For Each quoted As Match In Regex.Matches(statement, "'((?:[^']|'')*)'")
+            args.Add(quoted.Groups(1).Value.Replace("''", "'"))
+        Next
+        Select Case name.ToLower()
+            Case "ticketsearch_logticketsearch", "ticketsearch_logticketprint"
+                Execute("INSERT INTO ticketsearch_log (logged, procedure_name, account, arguments) VALUES (datetime('now', 'localtime'), @p0, @p1, @p2)",
+                        New String() {name, args(0), String.Join(";", args.ToArray())})
+                Return Run("SELECT 1 AS result", New String() {})
+            Case Else
+                Throw New Exception("Unknown procedure " & name)
+        End Select
+    End Function
+
+    Private Function Run(ByVal sql As String, ByVal values() As String) As DataTable
+        Dim table As New DataTable()
+        Using command As SqliteCommand = Prepare(sql, values), adapter As New SqliteDataAdapter(command)
+            adapter.Fill(table)
+        End Using
+        Return table
+    End Function
+
+    Private Sub Execute(ByVal sql As String, ByVal values() As String)
+        Using command As SqliteCommand = Prepare(sql, values)
+            command.ExecuteNonQuery()
+        End Using
+    End Sub
+
+    Private Function Prepare(ByVal sql As String, ByVal values() As String) As SqliteCommand
+        Dim command As New SqliteCommand(sql, m_Db)
+        For i As Integer = 0 To values.Length - 1
+            command.Parameters.AddWithValue("@p" & i, values(i))
+        Next
+        Return command
+    End Function
+
+End Class

@@ -1,0 +1,40 @@
+Public Class LoginTests
+
+    <Fact>
+    Public Sub GoodLoginLoadsTheStartupData()
+        Using server As New StandIn()
+            Dim app As TicketSearch.AppData = server.Login()
+            Assert.NotNull(app)
+            Assert.Equal("VUPS", app.m_szCenterName)
+            Assert.Equal("STANDIN", app.m_szServerName)
+            Assert.Equal("Administrator", app.m_szUserIngroup)
+            Assert.True(app.m_bMemberAccess_FULL)
+            Assert.Equal(3, app.GET_MEMBER_CODES_ARRAY().Count)
+            Assert.Equal(3, app.GET_COUNTIES().Count)
+            Assert.NotEmpty(app.GET_TICKET_COLUMNS())
+            Assert.True(app.HAVE_DB_INDEX("Tickets", "work_date"))
+            Assert.Equal(3, app.m_RESPONSE_TYPES.Count)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub WrongPasswordIsRefused()
+        Using server As New StandIn()
+            Dim client As TicketSearch.Lanletra = server.Connect("admin", "wrong")
+            Assert.StartsWith("ERR", client.GetVer("getver;/ticketsearch/TicketSearch.exe"))
+            Assert.Null(server.Login("admin", "wrong"))
+            Assert.Equal(GetType(TicketSearch.Form1).Assembly.GetName().Version.ToString(),
+                         server.Connect().GetVer("getver;/ticketsearch/TicketSearch.exe"))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub StatementTheServerCannotRunFailsLoudly()
+        Using server As New StandIn()
+            Dim ex As Exception = Assert.ThrowsAny(Of Exception)(
+                Function() server.Connect().GetSqlDs("SELECT [no_such_column] FROM [Tickets] WITH (NOLOCK)"))
+            Assert.StartsWith("ERR", ex.Message)
+        End Using
+    End Sub
+
+End Class
