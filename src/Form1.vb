@@ -192,10 +192,10 @@ Public Class Form1
 
         Dim bHave_BillingLogin As Boolean
         bHave_BillingLogin = False
-        ' The e-mail button is shown only for RENREREL on long-term storage, and enabled only when
+        ' The e-mail button is shown only for USAS on long-term storage, and enabled only when
         ' the list has rows.
         If (m_AppData.DataSource = AppData.SearchDataSource.LongTermServer) Then
-            If m_AppData.m_szCenterName = "RENREREL" Then
+            If m_AppData.m_szCenterName = "USAS" Then
                 bHave_BillingLogin = True
             End If
         End If
@@ -255,7 +255,7 @@ Public Class Form1
 
         ' The flag is cleared before the search dialog, so a log entry is added only if it is set
         ' again for this search.
-        If (m_AppData.m_szCenterName = "RENREREL") AndAlso (m_AppData.DataSource = AppData.SearchDataSource.LongTermServer) Then
+        If (m_AppData.m_szCenterName = "USAS") AndAlso (m_AppData.DataSource = AppData.SearchDataSource.LongTermServer) Then
             m_AppData.m_bBilling_Logged = False
         End If
 
@@ -285,9 +285,9 @@ Public Class Form1
         ' result index 0.
         GetDataParam.m_SQLDS_COMMANDS.Add(szSQL)
 
-        ' The billing log is sent after the search in the same run, only for RENREREL on long-term
+        ' The billing log is sent after the search in the same run, only for USAS on long-term
         ' storage and only when m_bBilling_Logged is True after the search dialog.
-        If (m_AppData.m_szCenterName = "RENREREL") AndAlso (m_AppData.DataSource = AppData.SearchDataSource.LongTermServer) Then
+        If (m_AppData.m_szCenterName = "USAS") AndAlso (m_AppData.DataSource = AppData.SearchDataSource.LongTermServer) Then
             If m_AppData.m_bBilling_Logged Then
 
                 ' Quotes are doubled in the text values; brackets and dots are stripped from the
@@ -551,7 +551,7 @@ Public Class Form1
         End If
 
         'responses
-        If m_AppData.HAVE_TICKET_TABLE("Ticket_Responses", szSearchDB) And (Not (m_AppData.m_szCenterName = "CYVELIX")) Then
+        If m_AppData.HAVE_TICKET_TABLE("Ticket_Responses", szSearchDB) And (Not (m_AppData.m_szCenterName = "JULIE")) Then
             szSQL = String.Format("SELECT TR.*, M.[code], M.[name] FROM {0}[Ticket_Responses] TR, {0}[Members] M WHERE [ticket] = '{1}' AND TR.[member_id] = M.[member_id] ORDER BY M.[code], TR.[revision], TR.[responded];", szSearchDB, ticket)
             SB.Append(szSQL)
         Else
@@ -568,8 +568,8 @@ Public Class Form1
             SB.Append("SELECT 1;")
         End If
 
-        'LORVEMEX: Place(s) --
-        If (m_AppData.m_szCenterName = "LORVEMEX") And m_AppData.HAVE_TICKET_TABLE("Ticket_Places", "") Then
+        'OUPS: Place(s) --
+        If (m_AppData.m_szCenterName = "OUPS") And m_AppData.HAVE_TICKET_TABLE("Ticket_Places", "") Then
             SB.AppendFormat("SELECT * FROM {0}[Ticket_Places] WHERE [ticket]='{1}' and [revision]='{2}';", szSearchDB, ticket, revision)
         Else
             SB.Append("SELECT 1;")
@@ -611,11 +611,11 @@ Public Class Form1
         'appointments
         If m_AppData.HAVE_TICKET_TABLE("Ticket_Appointments", szSearchDB) Then TData.m_DT_Ticket_Appointments = TData.m_DS.Tables(7)
 
-        If m_AppData.HAVE_TICKET_TABLE("Ticket_Responses", szSearchDB) And (Not (m_AppData.m_szCenterName = "CYVELIX")) Then TData.m_DT_Ticket_Responses = TData.m_DS.Tables(8)
+        If m_AppData.HAVE_TICKET_TABLE("Ticket_Responses", szSearchDB) And (Not (m_AppData.m_szCenterName = "JULIE")) Then TData.m_DT_Ticket_Responses = TData.m_DS.Tables(8)
 
         If m_AppData.m_szCenterName = "UTAH" Then TData.m_DT_Member_Contacts = TData.m_DS.Tables(9)
 
-        If m_AppData.m_szCenterName = "LORVEMEX" Then TData.m_DT_Ticket_Places = TData.m_DS.Tables(10)
+        If m_AppData.m_szCenterName = "OUPS" Then TData.m_DT_Ticket_Places = TData.m_DS.Tables(10)
 
         Return TData
 
@@ -691,7 +691,7 @@ Public Class Form1
         End If
 
         'responses
-        If m_AppData.HAVE_TICKET_TABLE("Ticket_Responses", "") And (Not (m_AppData.m_szCenterName = "CYVELIX")) Then
+        If m_AppData.HAVE_TICKET_TABLE("Ticket_Responses", "") And (Not (m_AppData.m_szCenterName = "JULIE")) Then
             szSQL = String.Format("SELECT TR.*, M.[code], M.[name] FROM [Ticket_Responses] TR, [Members] M WHERE [ticket] = '{0}' AND TR.[member_id] = M.[member_id] ORDER BY M.[code], TR.[revision], TR.[responded];", ticket)
             GetDataParam.m_SQLDS_COMMANDS.Add(szSQL)
         Else
@@ -710,8 +710,8 @@ Public Class Form1
             GetDataParam.m_SQLDS_COMMANDS.Add("SELECT 1;")
         End If
 
-        'LORVEMEX: Place(s) --
-        If m_AppData.m_szCenterName = "LORVEMEX" And m_AppData.HAVE_TICKET_TABLE("Ticket_Places", "") Then
+        'OUPS: Place(s) --
+        If m_AppData.m_szCenterName = "OUPS" And m_AppData.HAVE_TICKET_TABLE("Ticket_Places", "") Then
             szSQL = String.Format("SELECT * FROM [Ticket_Places] WHERE [ticket]='{0}' and [revision]='{1}'", ticket, revision)
             GetDataParam.m_SQLDS_COMMANDS.Add(szSQL)
         Else
@@ -767,7 +767,7 @@ Public Class Form1
             TData.m_DT_Ticket_Appointments = DS.Tables(0)
         End If
 
-        If m_AppData.HAVE_TICKET_TABLE("Ticket_Responses", "") And (Not (m_AppData.m_szCenterName = "CYVELIX")) Then
+        If m_AppData.HAVE_TICKET_TABLE("Ticket_Responses", "") And (Not (m_AppData.m_szCenterName = "JULIE")) Then
             DS = DirectCast(GetDataParam.m_SQLDS_COMMANDS_RESULTS(8), DataSet)
             TData.m_DT_Ticket_Responses = DS.Tables(0)
         End If
@@ -778,8 +778,8 @@ Public Class Form1
             TData.m_DT_Member_Contacts = DS.Tables(0)
         End If
 
-        'LORVEMEX: Place(s)
-        If m_AppData.m_szCenterName = "LORVEMEX" And m_AppData.HAVE_TICKET_TABLE("Ticket_Places", "") Then
+        'OUPS: Place(s)
+        If m_AppData.m_szCenterName = "OUPS" And m_AppData.HAVE_TICKET_TABLE("Ticket_Places", "") Then
             DS = DirectCast(GetDataParam.m_SQLDS_COMMANDS_RESULTS(10), DataSet)
             TData.m_DT_Ticket_Places = DS.Tables(0)
         End If

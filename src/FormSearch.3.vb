@@ -76,7 +76,7 @@ Partial Public Class FormSearch
             End If
         End If
 
-        If m_AppData.m_szCenterName = "RENREREL" Then
+        If m_AppData.m_szCenterName = "USAS" Then
             Me.Label_PLACE.Text = "City"
             Me.Label_CATEGORY.Visible = False
             Me.Label_CATEGORY.Enabled = False
@@ -95,7 +95,7 @@ Partial Public Class FormSearch
             Me.txtMember.Enabled = True
             Me.txtMember.Location = ComboBox_Member.Location
 
-            ' Or evaluates both sides, so m_szUserIngroup must not be Nothing for RENREREL even when
+            ' Or evaluates both sides, so m_szUserIngroup must not be Nothing for USAS even when
             ' IsWebUser is True.
             If m_AppData.IsWebUser Or m_AppData.m_szUserIngroup.ToUpper.StartsWith("WEB") Then
                 Me.ComboBox_Channel.Enabled = False
@@ -115,10 +115,10 @@ Partial Public Class FormSearch
         Me.LabelRemarks.Visible = False
         Me.txtRemarks.Visible = False
 
-        ' This block runs after the web-user block above. For RENREREL it makes the Verified combo
+        ' This block runs after the web-user block above. For USAS it makes the Verified combo
         ' visible and enabled again even for web users, so moving it earlier would change what web
         ' users see.
-        If m_AppData.m_szCenterName = "RENREREL" Or m_AppData.m_szCenterName = "UTAH" Then
+        If m_AppData.m_szCenterName = "USAS" Or m_AppData.m_szCenterName = "UTAH" Then
             Me.ComboBoxVerified.Enabled = True
             Me.ComboBoxVerified.Visible = True
             Me.LabelVerified.Visible = True
@@ -132,14 +132,14 @@ Partial Public Class FormSearch
         End If
 
 
-        ' This is a prefix match, so any centre name beginning with PELROVIA keeps the UOB filter.
-        If m_AppData.m_szCenterName.StartsWith("PELROVIA") = False Then
+        ' This is a prefix match, so any centre name beginning with NCOC keeps the UOB filter.
+        If m_AppData.m_szCenterName.StartsWith("NCOC") = False Then
             Me.LabelUOB.Visible = False
             Me.ComboBoxUOB.Visible = False
             Me.ComboBoxUOB.Enabled = False
         End If
 
-        If (m_AppData.m_szCenterName = "LORVEMEX") Then
+        If (m_AppData.m_szCenterName = "OUPS") Then
             Me.Label19.Enabled = False
             Me.Label19.Visible = False
             Me.txtHeader.Enabled = False
@@ -155,7 +155,7 @@ Partial Public Class FormSearch
             Me.TabControl1.TabPages.Remove(Me.TabPage_HELP)
         End If
 
-        If Not (m_AppData.m_szCenterName = "CYVELIX") Then
+        If Not (m_AppData.m_szCenterName = "JULIE") Then
             Me.Label_Depth.Visible = False
             Me.Label_Depth.Enabled = False
             Me.ComboBoxDepth7ft.Enabled = False
@@ -170,7 +170,7 @@ Partial Public Class FormSearch
         txtComments.Visible = m_AppData.CommentsTabVisible
         txtComments.Enabled = m_AppData.CommentsTabVisible
 
-        If (m_AppData.m_szCenterName = "CYVELIX") Then
+        If (m_AppData.m_szCenterName = "JULIE") Then
             Label_Extent.Visible = True
             txtExtent.Visible = True
             txtExtent.Enabled = True
@@ -184,8 +184,8 @@ Partial Public Class FormSearch
         Me.ComboBoxMaxRows.Items.Add("Limit 1,000")
         Me.ComboBoxMaxRows.Items.Add("Limit 2,500")
         Me.ComboBoxMaxRows.Items.Add("Limit 5,000")
-        ' Only RENREREL gets the 10,000-row option.
-        If m_AppData.m_szCenterName = "RENREREL" Then
+        ' Only USAS gets the 10,000-row option.
+        If m_AppData.m_szCenterName = "USAS" Then
             Me.ComboBoxMaxRows.Items.Add("Limit 10,000")
         End If
 
@@ -252,9 +252,9 @@ Partial Public Class FormSearch
             Me.ComboBox_TicketType.Items.Add(aType)
         Next
 
-        ' CYVELIX is matched by prefix here, but other CYVELIX checks in this form use exact
+        ' JULIE is matched by prefix here, but other JULIE checks in this form use exact
         ' equality.
-        If m_AppData.m_szCenterName.StartsWith("CYVELIX") = True Or m_AppData.m_szCenterName = "UTAH" Then
+        If m_AppData.m_szCenterName.StartsWith("JULIE") = True Or m_AppData.m_szCenterName = "UTAH" Then
             list = m_AppData.GET_TICKET_LOOKUPS()
             For Each szLookup In list
                 Me.ComboBoxLookup.Items.Add(szLookup)
@@ -275,7 +275,7 @@ Partial Public Class FormSearch
             Me.ComboBox_TicketCategory.Items.Add(aCategory)
         Next
 
-        If (m_AppData.m_szCenterName = "RENREREL") Then
+        If (m_AppData.m_szCenterName = "USAS") Then
         Else
             list = m_AppData.GET_USER_CHANNELS()
             If (m_AppData.m_szCenterName = "UTAH") Then
@@ -292,7 +292,7 @@ Partial Public Class FormSearch
             Next
         End If
 
-        If m_AppData.m_szCenterName = "RENREREL" Then
+        If m_AppData.m_szCenterName = "USAS" Then
         Else
             list = m_AppData.GET_USER_OPERATORS()
             For Each szName In list
@@ -332,7 +332,7 @@ Partial Public Class FormSearch
         Me.ComboBoxDepth7ft.Items.Add("NO")
         Me.ComboBoxDepth7ft.Items.Add("UNSURE")
 
-        If (m_AppData.m_szCenterName = "CYVELIX") Then
+        If (m_AppData.m_szCenterName = "JULIE") Then
             Me.Label_BestTime.Text = "Callback"
         Else
             Me.Label_BestTime.Visible = False
@@ -375,15 +375,15 @@ Partial Public Class FormSearch
         Me.CheckBoxRR.Enabled = False
         Me.CheckBoxMeet.Visible = False
         Me.CheckBoxMeet.Enabled = False
-        Me.CheckBoxMeet_TELLETIX.Visible = False
-        Me.CheckBoxMeet_TELLETIX.Enabled = False
+        Me.CheckBoxMeet_VUPS.Visible = False
+        Me.CheckBoxMeet_VUPS.Enabled = False
         Me.CheckBoxPolygon.Visible = False
         Me.CheckBoxPolygon.Enabled = False
         Me.CheckBoxPreMarked.Visible = False
         Me.CheckBoxPreMarked.Enabled = False
 
         Select Case m_AppData.m_szCenterName
-            Case "BRIMENEX", "MIRIBEX"
+            Case "MISDIG", "MISSDIG"
                 CheckBoxBoring.Visible = True
                 Me.CheckBoxBoring.Enabled = True
                 Me.CheckBoxOnGoing.Visible = True
@@ -393,21 +393,21 @@ Partial Public Class FormSearch
                 Me.CheckBoxMeet.Visible = True
                 Me.CheckBoxMeet.Enabled = True
 
-            Case "TELLETIX"
+            Case "VUPS"
                 Me.CheckBoxBlasting.Visible = True
                 Me.CheckBoxBlasting.Enabled = True
                 Me.CheckBoxBoring.Visible = True
                 Me.CheckBoxBoring.Enabled = True
-                Me.CheckBoxMeet_TELLETIX.Visible = True
-                Me.CheckBoxMeet_TELLETIX.Enabled = True
+                Me.CheckBoxMeet_VUPS.Visible = True
+                Me.CheckBoxMeet_VUPS.Enabled = True
 
             Case "UTAH"
                 Me.CheckBoxMeet.Visible = True
                 Me.CheckBoxMeet.Enabled = True
 
-            ' On CYVELIX, the polygon option appears only for groups starting with ADMIN. Boring
+            ' On JULIE, the polygon option appears only for groups starting with ADMIN. Boring
             ' and pre-marked appear for every user.
-            Case "CYVELIX"
+            Case "JULIE"
                 If (m_AppData.m_szUserIngroup.ToUpper().StartsWith("ADMIN")) Then
                     Me.CheckBoxPolygon.Visible = True
                     Me.CheckBoxPolygon.Enabled = True

@@ -79,7 +79,7 @@ Partial Public Class FormSearch
 					Return False
 				Else
 					'determine the ticket length according to the year of data we are searching
-					If m_AppData.m_szCenterName.StartsWith("PELROVIA") Then
+					If m_AppData.m_szCenterName.StartsWith("NCOC") Then
 						' The year is the text after the last underscore of the database name, so
 						' "Name_2006" gives 2006. For this centre, years before 2007 expect
 						' 8-character tickets. Int32.Parse throws if that suffix is not a number.
@@ -93,7 +93,7 @@ Partial Public Class FormSearch
 			.m_szTicket = ExpandTicketNumber(Me.txtTicket.Text.Trim, nExpectedTicketLength)
 			.m_szTicketType = Me.ComboBox_TicketType.Text.Trim
 			' This centre enters priority as free text. Other centres choose it from the combo.
-			If m_AppData.m_szCenterName = "RENREREL" Then
+			If m_AppData.m_szCenterName = "USAS" Then
 				.m_szTicketPriority = Me.txtTicketPriority.Text.Trim
 			Else
 				.m_szTicketPriority = Me.ComboBox_TicketPriority.Text.Trim
@@ -106,7 +106,7 @@ Partial Public Class FormSearch
 
 			' For this centre the member code is always typed. A non-empty code must pass
 			' HAVE_MEMBER.
-			If m_AppData.m_szCenterName = "RENREREL" Then
+			If m_AppData.m_szCenterName = "USAS" Then
 				.m_szMember = Me.txtMember.Text.Trim
 				If .m_szMember.Length > 0 Then
 					If Not m_AppData.HAVE_MEMBER(.m_szMember) Then
@@ -256,8 +256,8 @@ Partial Public Class FormSearch
 				Case CheckState.Unchecked : .m_bit_RR = -1
 			End Select
 			' This centre has its own Meet checkbox. Only one of the two boxes feeds m_bit_Meet.
-			If m_AppData.m_szCenterName = "TELLETIX" Then
-				Select Case Me.CheckBoxMeet_TELLETIX.CheckState
+			If m_AppData.m_szCenterName = "VUPS" Then
+				Select Case Me.CheckBoxMeet_VUPS.CheckState
 					Case CheckState.Checked : .m_bit_Meet = 1
 					Case CheckState.Indeterminate : .m_bit_Meet = 0
 					Case CheckState.Unchecked : .m_bit_Meet = -1

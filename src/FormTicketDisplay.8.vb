@@ -67,13 +67,13 @@ Partial Public Class FormTicketDisplay
         ' starting with WEB.
         If (m_AppData.m_szCenterName = "USAS" AndAlso (Not m_AppData.m_szUserIngroup.ToUpper.StartsWith("WEB"))) Then
             If (Not IsDBNull(drw("comments"))) Then
-                txtRemarksUSAS.Text = CType(drw("comments"), String)
+                txtRemarksRENREREL.Text = CType(drw("comments"), String)
             End If
             ' Trim makes whitespace-only remarks count as empty here, unlike the Comments tab test
             ' above.
-            If (txtRemarksUSAS.Text.Trim.Length = 0) Then TabControlTicket.TabPages.Remove(TabPage_USAS_Remarks)
+            If (txtRemarksRENREREL.Text.Trim.Length = 0) Then TabControlTicket.TabPages.Remove(TabPage_RENREREL_Remarks)
         Else
-            TabControlTicket.TabPages.Remove(TabPage_USAS_Remarks)
+            TabControlTicket.TabPages.Remove(TabPage_RENREREL_Remarks)
         End If
 
         ' ********************************************************************************************************************

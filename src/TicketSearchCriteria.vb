@@ -286,7 +286,7 @@ Public Class TicketSearchCriteria
 		Dim bPolygonVertices As Boolean = False
 		Dim bPlaces As Boolean = False
 
-		If (theAppData.m_szCenterName = "LORVEMEX") Then
+		If (theAppData.m_szCenterName = "OUPS") Then
 			If (Me.m_szPlace.Length > 0) Then bPlaces = True
 		End If
 
@@ -626,7 +626,7 @@ Public Class TicketSearchCriteria
 		End If
 
 		If (m_bit_Boring <> 0) Then
-			If (theAppData.m_szCenterName = "CYVELIX") Then
+			If (theAppData.m_szCenterName = "JULIE") Then
 				Select Case m_bit_Boring
 					Case -1 ' false
 						sql.Append(" AND T.[boring]='N'")
@@ -896,7 +896,7 @@ Public Class TicketSearchCriteria
 
 		If (Me.m_szBestTime.Length > 0) Then
 			Dim szTimeString As String = "BestTime"
-			If (szCenter = "CYVELIX") Then szTimeString = "Callback"
+			If (szCenter = "JULIE") Then szTimeString = "Callback"
 			If (sql.Length > 0) Then sql.Append(", ")
 			sql.AppendFormat("{0} like {1}", szTimeString, Me.m_szBestTime)
 		End If
