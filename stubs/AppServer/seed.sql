@@ -217,7 +217,7 @@ INSERT INTO Tickets (id, ticket, revision, original_ticket, type, priority, cate
     completed, started, work_date, expires, replace_by_date, response_due, meet_date, legal_date, original_date, client_time, client_secs,
     meet, boring, emergency, white_paint)
 VALUES
- (1, 'A000000101', '00', NULL, 'NORM', 'NORM', 'LREQ', 'STREET', 'ROUTINE', 'oper1', 'oper1', '001', '001', 'Riverbend Water Co', 'WATER MAIN REPAIR',
+ (1, 'A000000101', '00', '', 'NORM', 'NORM', 'LREQ', 'STREET', 'ROUTINE', 'oper1', 'oper1', '001', '001', 'Riverbend Water Co', 'WATER MAIN REPAIR',
   'Example Paving LLC', '5550300001', 'Pat Sample', '5550300002', 'CONT', 'Lee Example', '5550300003', '12 Quarry Ln', 'Northwood', 'OH', '43001',
   'pat@paving.example', 'MORNINGS', 'OH', 'ALDER', '39', '001', 'NORTHWOOD', 'MAPLE RIDGE', '100', '180', 'MAPLE RIDGE RD', 'OAK ST', 'ELM ST', '7',
   '40.1010', '-82.5010', 'MARK BOTH SIDES OF MAPLE RIDGE RD FROM OAK ST TO ELM ST', 'CALL BEFORE ARRIVAL', 'GATE CODE 1234', '200 FT', 'WO-5521', 'MAP 12',
@@ -228,7 +228,7 @@ VALUES
   datetime('now', 'localtime', '+1 day', 'start of day', '+10 hours'), datetime('now', 'localtime', '+2 days', 'start of day'),
   datetime('now', 'localtime', '-1 day', 'start of day', '+9 hours'), datetime('now', 'localtime', '-1 day', 'start of day', '+8 hours', '+50 minutes'), 95,
   1, 0, 0, 1),
- (2, 'A000000102', '00', NULL, 'EMER', 'EMER', 'LREQ', 'GRID', 'EMERGENCY', 'oper1', 'oper1', '001', '001', 'Northgate Electric', 'POLE REPLACEMENT',
+ (2, 'A000000102', '00', '', 'EMER', 'EMER', 'LREQ', 'GRID', 'EMERGENCY', 'oper1', 'oper1', '001', '001', 'Northgate Electric', 'POLE REPLACEMENT',
   'Brightline Electric Inc', '5550300011', 'Sam Placeholder', '5550300012', 'CONT', 'Sam Placeholder', '5550300012', '9 Spark Ave', 'Fernvale', 'OH', '43003',
   'sam@brightline.example', 'ANYTIME', 'OH', 'BIRCH', '39', '003', 'FERNVALE', '', '2200', '2200', 'HOLLOW CREEK RD', 'MILL RD', '', '',
   '40.2020', '-82.6020', 'AROUND POLE 2200 HOLLOW CREEK RD', 'CREW ON SITE', '', '50 FT', 'WO-5522', 'MAP 14',
@@ -250,7 +250,7 @@ VALUES
   datetime('now', 'localtime', '+3 days', 'start of day'), datetime('now', 'localtime', '+3 days', 'start of day'),
   datetime('now', 'localtime', '-6 days', 'start of day', '+10 hours'), datetime('now', 'localtime', 'start of day', '+7 hours', '+45 minutes'), 0,
   0, 1, 0, 0),
- (4, 'A000000104', '00', NULL, 'NORM', 'NORM', 'DSGN', 'GRID', 'DESIGN', 'admin', 'admin', '000', '000', 'Tallgrass Telecom', 'FIBER DESIGN',
+ (4, 'A000000104', '00', '', 'NORM', 'NORM', 'DSGN', 'GRID', 'DESIGN', 'admin', 'admin', '000', '000', 'Tallgrass Telecom', 'FIBER DESIGN',
   'Summit Surveyors', '5550300031', 'Alex Invented', '5550300032', 'CONT', 'Alex Invented', '5550300032', '77 Ridge Way', 'Northwood', 'OH', '43001',
   'alex@summit.example', 'MORNINGS', 'OH', 'ALDER', '39', '001', 'NORTHWOOD', 'PINE HILL', '300', '420', 'PINE HILL DR', 'OAK ST', '', '',
   '40.1110', '-82.5110', 'ALONG PINE HILL DR FOR PLANNED FIBER ROUTE', '', '', '500 FT', 'WO-5524', 'MAP 12',

@@ -32,6 +32,31 @@ Public Class StandIn
         Return If(success, app, Nothing)
     End Function
 
+    ' The main window with the logged-in data, as Form1 holds it after its start (not shown).
+    Public Shared Function MainWindow(ByVal app As TicketSearch.AppData) As TicketSearch.Form1
+        Dim main As New TicketSearch.Form1()
+        main.m_AppData = app
+        main.m_SearchCriteria = New TicketSearch.TicketSearchCriteria(app.GET_TICKET_COLUMNS())
+        Return main
+    End Function
+
+    ' The ticket window that Form1's DETAILS opens for the ticket, loaded (shown) and ready.
+    Public Shared Function OpenTicket(ByVal main As TicketSearch.Form1, ByVal ticket As String, ByVal revision As String) As TicketSearch.FormTicketDisplay
+        Dim row As DataRow = main.m_AppData.m_Lanletra.GetSqlDs(String.Format(
+            "SELECT [id], [ticket], [revision], [original_ticket] FROM [Tickets] WHERE [ticket] = '{0}' AND [revision] = '{1}'", ticket, revision)).Tables(0).Rows(0)
+        Dim load As Reflection.MethodInfo = GetType(TicketSearch.Form1).GetMethod("LOAD_TICKET_DATA", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
+        Dim display As New TicketSearch.FormTicketDisplay()
+        display.m_AppData = main.m_AppData
+        display.m_TicketData = CType(load.Invoke(main, New Object() {row}), TicketSearch.CTicketData)
+        display.Show()
+        Return display
+    End Function
+
+    ' A control of a form by its name.
+    Public Shared Function Find(Of T As Control)(ByVal form As Form, ByVal name As String) As T
+        Return CType(form.Controls.Find(name, True)(0), T)
+    End Function
+
     Public Sub Dispose() Implements IDisposable.Dispose
         Server.Stop()
     End Sub
