@@ -973,7 +973,7 @@ Public Class Form1
             Dim ListViewOrder(nColCount - 1) As Integer
             ' The column order array gives display order, so the printout follows columns the user
             ' dragged; hdr.Index is still the data index used for SubItems.
-            Dim hResult As IntPtr = Win32API.SendMessage(ListViewTickets.Handle, Win32API.LVM_GETCOLUMNORDERARRAY, nColCount, ListViewOrder)
+            Win32API.ListView_GetColumnOrderArray(ListViewTickets, ListViewOrder)
 
             Dim hdr As ColumnHeader
             Dim nCol As Integer
@@ -1207,7 +1207,7 @@ Public Class Form1
 
     Private Sub ListViewTickets_KeyDown(ByVal sender As System.Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles ListViewTickets.KeyDown
         'select all on CTRL-A:
-        If e.KeyValue = 65 And e.Control And Not e.Alt Then
+        If e.KeyCode = Keys.A And e.Control And Not e.Alt Then
 
             Dim lvi As ListViewItem
 

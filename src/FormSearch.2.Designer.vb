@@ -148,7 +148,7 @@ Partial Class FormSearch
         'btnCount
         '
         Me.btnCount.BackColor = System.Drawing.SystemColors.Control
-        Me.btnCount.DialogResult = System.Windows.Forms.DialogResult.Cancel
+        Me.btnCount.DialogResult = System.Windows.Forms.DialogResult.Retry
         Me.btnCount.Location = New System.Drawing.Point(584, 16)
         Me.btnCount.Name = "btnCount"
         Me.btnCount.Size = New System.Drawing.Size(64, 24)

@@ -495,11 +495,11 @@ Partial Public Class FormSearch
 		UpdateUI()
 	End Sub
 	'-----------------------------
-	Private Sub ComboBoxResponse_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs)
+	Private Sub ComboBoxResponse_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles ComboBoxResponse.SelectedIndexChanged
 		UpdateUI()
 	End Sub
 	'-----------------------------
-	Private Sub ComboBoxResponse_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+	Private Sub ComboBoxResponse_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ComboBoxResponse.TextChanged
 		UpdateUI()
 	End Sub
 	'-----------------------------

@@ -7,27 +7,21 @@ Public Class Win32API
     Public Const LVM_GETCOLUMNORDERARRAY As Integer = 4155
     Declare Auto Function SendMessage Lib "User32.dll" (ByVal hWnd As IntPtr, ByVal msg As Integer, ByVal wParam As Integer, ByVal lParam() As Integer) As IntPtr
     Public Shared Function ListView_SetColumnOrderArray(ByRef LV As System.Windows.Forms.ListView, ByRef columns() As Integer) As Boolean
-        Dim iCount As Integer = LV.Columns.Count
-        ' wParam is the column count, so columns must hold at least that many entries; a zero
-        ' result means failure.
-        Dim iRet As IntPtr = SendMessage(LV.Handle, LVM_SETCOLUMNORDERARRAY, iCount, columns)
-        If iRet.ToInt32() = 0 Then
-            Return False
-        End If
+        ' columns(i) is the column shown at display position i; it must hold one entry a column.
+        If columns.Length < LV.Columns.Count Then Return False
+        For i As Integer = 0 To LV.Columns.Count - 1
+            LV.Columns(columns(i)).DisplayIndex = i
+        Next
         Return True
     End Function
     Public Shared Function ListView_GetColumnOrderArray(ByRef LV As System.Windows.Forms.ListView, ByRef columns() As Integer) As Boolean
-        Dim iCount As Integer = LV.Columns.Count
-        ' The VB upper bound makes this iCount + 1 elements; only the first iCount are filled.
-        Dim iCol(iCount) As Integer
-        Dim iRet As IntPtr = SendMessage(LV.Handle, LVM_GETCOLUMNORDERARRAY, iCount, iCol)
-        If iRet.ToInt32() = 0 Then
-            Return False
-        End If
+        Dim iCol(LV.Columns.Count - 1) As Integer
+        For Each hdr As System.Windows.Forms.ColumnHeader In LV.Columns
+            iCol(hdr.DisplayIndex) = hdr.Index
+        Next
         columns = iCol
         Return True
     End Function
-
     ''' <summary>
     ''' Gives original column indexes in display order, e.g. "2,0,1" when column 2 is shown first.
     ''' </summary>

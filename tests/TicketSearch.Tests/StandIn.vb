@@ -35,6 +35,7 @@ Public Class StandIn
     ' The main window with the logged-in data, as Form1 holds it after its start (not shown).
     Public Shared Function MainWindow(ByVal app As TicketSearch.AppData) As TicketSearch.Form1
         Dim main As New TicketSearch.Form1()
+        Dim listHandle As IntPtr = Find(Of ListView)(main, "ListViewTickets").Handle
         main.m_AppData = app
         main.m_SearchCriteria = New TicketSearch.TicketSearchCriteria(app.GET_TICKET_COLUMNS())
         Return main
@@ -52,8 +53,50 @@ Public Class StandIn
         Return display
     End Function
 
+    ' Runs action, which opens modal dialogs, while a timer plays the user: every message box is
+    ' read and closed, and each open dialog of a type in handlers is handed to its handler, tick
+    ' after tick, whenever the handler's last call has returned. Gives the message box texts.
+    Public Shared Function Drive(ByVal action As Action, ByVal handlers As Dictionary(Of Type, Action(Of Form))) As List(Of String)
+        Dim messages As New List(Of String)
+        Dim busy As New HashSet(Of Form)
+        Dim timer As New Timer With {.Interval = 100}
+        AddHandler timer.Tick,
+            Sub()
+                For Each f As Form In Application.OpenForms.Cast(Of Form).ToList()
+                    If busy.Contains(f) OrElse Not f.Visible Then Continue For
+                    If f.GetType().Name = "MessageBoxForm" Then
+                        busy.Add(f)
+                        messages.Add(CStr(f.GetType().GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(f)))
+                        ' Its default button: OK or Yes.
+                        CType(f.AcceptButton, Button).PerformClick()
+                    ElseIf handlers.ContainsKey(f.GetType()) Then
+                        ' Outside the tick, so that the timer goes on while the handler waits.
+                        busy.Add(f)
+                        Dim target As Form = f
+                        f.BeginInvoke(Sub()
+                                          handlers(target.GetType())(target)
+                                          busy.Remove(target)
+                                      End Sub)
+                    End If
+                Next
+            End Sub
+        timer.Start()
+        Try
+            action()
+        Finally
+            timer.Stop()
+        End Try
+        Return messages
+    End Function
+
+    ' Calls a private method of the program's, as the control that it handles would.
+    Public Shared Sub Click(ByVal target As Object, ByVal handler As String)
+        Dim method As Reflection.MethodInfo = target.GetType().GetMethod(handler, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
+        method.Invoke(target, If(method.GetParameters().Length = 0, Nothing, New Object() {Nothing, Nothing}))
+    End Sub
+
     ' A control of a form by its name.
-    Public Shared Function Find(Of T As Control)(ByVal form As Form, ByVal name As String) As T
+    Public Shared Function Find(Of T As Control)(ByVal form As Control, ByVal name As String) As T
         Return CType(form.Controls.Find(name, True)(0), T)
     End Function
 
