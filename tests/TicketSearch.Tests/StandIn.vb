@@ -89,6 +89,20 @@ Public Class StandIn
         Return messages
     End Function
 
+    ' Handles the save dialog: saves as the given path.
+    Public Shared Function SaveAs(ByVal path As String) As KeyValuePair(Of Type, Action(Of Form))
+        Return New KeyValuePair(Of Type, Action(Of Form))(GetType(CommonDialog).GetNestedType("DialogForm", Reflection.BindingFlags.NonPublic),
+            Sub(f As Form)
+                Dim controls As List(Of Control) = f.Controls.Cast(Of Control).ToList()
+                controls.OfType(Of ComboBox).Single(Function(c) c.DropDownStyle = ComboBoxStyle.DropDown AndAlso c.GetType() Is GetType(ComboBox)).Text = path
+                AllControls(f).OfType(Of Button).First(Function(b) b.Text.Replace("&", "") = "Save").PerformClick()
+            End Sub)
+    End Function
+
+    Private Shared Function AllControls(ByVal parent As Control) As IEnumerable(Of Control)
+        Return parent.Controls.Cast(Of Control).SelectMany(Function(c) {c}.Concat(AllControls(c)))
+    End Function
+
     ' Calls a private method of the program's, as the control that it handles would.
     Public Shared Sub Click(ByVal target As Object, ByVal handler As String)
         Dim method As Reflection.MethodInfo = target.GetType().GetMethod(handler, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
