@@ -5,7 +5,7 @@ Public Class SearchTests
     ' Opens SEARCH in the main window, lets fill set up the dialog, then presses the button named
     ' (btnSearch or btnCount). A dialog that is refused, or that opens again, is cancelled. Gives
     ' the message boxes shown.
-    Private Shared Function Search(ByVal main As TicketSearch.Form1, ByVal fill As Action(Of TicketSearch.FormSearch), Optional ByVal button As String = "btnSearch") As List(Of String)
+    Friend Shared Function Search(ByVal main As TicketSearch.Form1, ByVal fill As Action(Of TicketSearch.FormSearch), Optional ByVal button As String = "btnSearch") As List(Of String)
         Dim first As Form = Nothing
         Dim clicked As Date
         Dim handlers As New Dictionary(Of Type, Action(Of Form))
@@ -28,7 +28,7 @@ Public Class SearchTests
         Return String.Join(",", list.Items.Cast(Of ListViewItem).Select(Function(i) i.Text).OrderBy(Function(t) t).ToArray())
     End Function
 
-    Private Shared Sub FromDaysAgo(ByVal search As Form, ByVal days As Integer)
+    Friend Shared Sub FromDaysAgo(ByVal search As Form, ByVal days As Integer)
         StandIn.Find(Of DateTimePicker)(search, "DateTimePicker_Completed_FROM").Value = Today.AddDays(-days)
     End Sub
 
