@@ -148,8 +148,8 @@ Public Class FormTicketPrinterThread
 				If (TD Is Nothing = False) Then
 
 					' One CMapData is reused for every ticket and reset first, so one ticket's map
-					' never carries into the next.
-					theMD.Reset()
+					' never carries into the next; a ticket without a map left it Nothing.
+					If (theMD Is Nothing) Then theMD = New CMapData() Else theMD.Reset()
 
 					If (m_bPrintMap = True) Then
 						If (GET_MAP_DATA(TD, theMD) = False) Then theMD = Nothing
@@ -825,7 +825,7 @@ Public Class FormTicketPrinterThread
 
 		End If
 
-		If (m_bPrintMap = True) Then
+		If (m_bPrintMap = True) AndAlso (MD IsNot Nothing) Then
 
 			Dim nMapMax As Integer
 

@@ -50,8 +50,7 @@ Public Class DetailTests
         Using server As New StandIn()
             Using display As TicketSearch.FormTicketDisplay = StandIn.OpenTicket(StandIn.MainWindow(server.Login()), "A000000103", "01")
                 Dim handlers As New Dictionary(Of Type, Action(Of Form))
-                Dim saveAs As KeyValuePair(Of Type, Action(Of Form)) = StandIn.SaveAs(path)
-                handlers.Add(saveAs.Key, saveAs.Value)
+                StandIn.AddCommonDialogs(handlers, path)
                 StandIn.Drive(Sub() StandIn.Find(Of Button)(display, "btnSaveTicket").PerformClick(), handlers)
                 Assert.Equal(StandIn.Find(Of TextBox)(display, "txtTicket").Text & vbCrLf, File.ReadAllText(path).Replace(vbLf, vbCrLf).Replace(vbCr & vbCrLf, vbCrLf))
             End Using

@@ -89,15 +89,19 @@ Public Class StandIn
         Return messages
     End Function
 
-    ' Handles the save dialog: saves as the given path.
-    Public Shared Function SaveAs(ByVal path As String) As KeyValuePair(Of Type, Action(Of Form))
-        Return New KeyValuePair(Of Type, Action(Of Form))(GetType(CommonDialog).GetNestedType("DialogForm", Reflection.BindingFlags.NonPublic),
+    ' Handles the common dialogs: the save dialog saves as savePath, the others are accepted.
+    Public Shared Sub AddCommonDialogs(ByVal handlers As Dictionary(Of Type, Action(Of Form)), Optional ByVal savePath As String = Nothing)
+        handlers(GetType(CommonDialog).GetNestedType("DialogForm", Reflection.BindingFlags.NonPublic)) =
             Sub(f As Form)
-                Dim controls As List(Of Control) = f.Controls.Cast(Of Control).ToList()
-                controls.OfType(Of ComboBox).Single(Function(c) c.DropDownStyle = ComboBoxStyle.DropDown AndAlso c.GetType() Is GetType(ComboBox)).Text = path
-                AllControls(f).OfType(Of Button).First(Function(b) b.Text.Replace("&", "") = "Save").PerformClick()
-            End Sub)
-    End Function
+                Dim save As Button = AllControls(f).OfType(Of Button).FirstOrDefault(Function(b) b.Text.Replace("&", "") = "Save")
+                If save Is Nothing Then
+                    CType(f.AcceptButton, Button).PerformClick()
+                Else
+                    f.Controls.OfType(Of ComboBox).Single(Function(c) c.DropDownStyle = ComboBoxStyle.DropDown AndAlso c.GetType() Is GetType(ComboBox)).Text = savePath
+                    save.PerformClick()
+                End If
+            End Sub
+    End Sub
 
     Private Shared Function AllControls(ByVal parent As Control) As IEnumerable(Of Control)
         Return parent.Controls.Cast(Of Control).SelectMany(Function(c) {c}.Concat(AllControls(c)))

@@ -2,7 +2,7 @@
 Public Class ToolsTests
 
     ' A main window listing the LREQ tickets of the last five days (A000000101, -102, -103).
-    Private Shared Function Listing(ByVal server As StandIn) As TicketSearch.Form1
+    Friend Shared Function Listing(ByVal server As StandIn) As TicketSearch.Form1
         Dim main As TicketSearch.Form1 = StandIn.MainWindow(server.Login())
         SearchTests.Search(main, Sub(f)
                                      SearchTests.FromDaysAgo(f, 5)
