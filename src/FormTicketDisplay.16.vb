@@ -16,7 +16,7 @@ Partial Public Class FormTicketDisplay
 
     Private Sub GetOrthoStreets()
 
-        Dim bmp As New System.Drawing.Bitmap(Map.Width, Map.Height, Imaging.PixelFormat.Format16bppRgb565)
+        Dim bmp As New System.Drawing.Bitmap(Map.Width, Map.Height, Imaging.PixelFormat.Format32bppRgb)
         Dim gr As Graphics = Graphics.FromImage(bmp)
         Dim rect As Rectangle = New Rectangle(0, 0, Map.Width, Map.Height)
         gr.SetClip(rect, Drawing2D.CombineMode.Replace)

@@ -450,7 +450,7 @@ Public Class Lanletra
 
                 client.Headers.Clear()
                 client.Headers.Add("Cache-Control", "no-cache")
-                OrthoImage = System.Drawing.Image.FromStream(client.OpenRead(String.Format("http://{0}:{1}{2}", web_host, web_port, parts(1))))
+                OrthoImage = System.Drawing.Image.FromStream(New MemoryStream(client.DownloadData(String.Format("http://{0}:{1}{2}", web_host, web_port, parts(1)))))
             Catch ex As Exception
                 Response = "ERR - " & ex.Message
                 GoTo OutOfLoop

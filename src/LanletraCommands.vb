@@ -780,7 +780,7 @@ RETRY:
         Try
             client.Headers.Clear()
             client.Headers.Add("Cache-Control", "no-cache")
-            map.Image = Image.FromStream(client.OpenRead(String.Format("http://{0}:{1}{2}", m_web_host, m_web_port, msg(1))))
+            map.Image = Image.FromStream(New MemoryStream(client.DownloadData(String.Format("http://{0}:{1}{2}", m_web_host, m_web_port, msg(1)))))
         Catch ex As Exception
             If GeminiAsk(ex.Message) = True Then GoTo RETRY
             sz = "ERR - " & ex.Message

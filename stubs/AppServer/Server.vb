@@ -1,6 +1,7 @@
 ' Stand-in for the center's application server and the SQL Server behind it, which can't be had
 ' here. It answers the client's HTTP protocol on 127.0.0.1: the /Parsley clock, the encrypted
-' commands on /LanletraRequest (getver, GetIni, time, sqlds, sqlbulk) and the crash reports, and
+' commands on /LanletraRequest (getver, GetIni, time, sqlds, sqlbulk, the map's QMBulk and QMcmd,
+' see Map.vb) and the crash reports, and
 ' runs the client's T-SQL on an in-memory SQLite database made from seed.sql (see TSql.vb).
 Imports System.Net
 Imports System.Reflection
@@ -13,6 +14,7 @@ Public Class Server
     Private m_ExePath As String
     Private m_Settings As String
     Private m_Thread As Thread
+    Private m_Map As Map
 
     ' port: where to listen; exePath: the TicketSearch.exe whose version getver answers and
     ' which is served for download; center: the center name to report, or Nothing for the one
@@ -29,6 +31,7 @@ Public Class Server
         Using command As New SqliteCommand(File.ReadAllText(Path.Combine(folder, "seed.sql")), m_Db)
             command.ExecuteNonQuery()
         End Using
+        m_Map = New Map(m_Db)
         m_Listener.Prefixes.Add(String.Format("http://127.0.0.1:{0}/", port))
     End Sub
 
@@ -76,6 +79,8 @@ Public Class Server
             Reply(context, Now.ToString("yyyy-MM-dd HH:mm:ss"))
         ElseIf request.HttpMethod = "GET" AndAlso urlPath.EndsWith("/" & Path.GetFileName(m_ExePath), StringComparison.OrdinalIgnoreCase) Then
             Reply(context, File.ReadAllBytes(m_ExePath))
+        ElseIf request.HttpMethod = "GET" AndAlso m_Map.Image(urlPath) IsNot Nothing Then
+            Reply(context, m_Map.Image(urlPath))
         ElseIf request.HttpMethod = "POST" AndAlso urlPath = "/LanletraRequest" Then
             Reply(context, Command(body))
         ElseIf request.HttpMethod = "POST" AndAlso urlPath.ToLower() = "/newtinweb/errorreport.nas" Then
@@ -114,6 +119,10 @@ Public Class Server
                 Return Now.ToString("yyyy-MM-dd HH:mm:ss")
             Case "sqlds", "sqlbulk"
                 Return Query(argument)
+            Case "qmbulk"
+                Return m_Map.Bulk(argument)
+            Case "qmcmd"
+                Return m_Map.Zoom(argument)
             Case Else
                 Return "ERR - Unknown command: " & fields(3)
         End Select

@@ -320,3 +320,64 @@ INSERT INTO Ticket_Places VALUES ('A000000101', '00', 'NORTHWOOD', 'OH', 'ALDER'
 CREATE TABLE program_log (created DATETIME, account TEXT, host TEXT, ip TEXT, program TEXT, revision TEXT);
 CREATE TABLE error_reports (received DATETIME, message TEXT);
 CREATE TABLE ticketsearch_log (logged DATETIME, procedure_name TEXT, account TEXT, arguments TEXT);
+
+-- Map layers (QMBulk, Map.vb): the layer's attributes and its geometry "x,y,x,y[:x,y,...]" in
+-- longitude,latitude; made-up features around the seed tickets.
+CREATE TABLE map_roads (id INTEGER PRIMARY KEY, fullname TEXT COLLATE NOCASE, fename TEXT COLLATE NOCASE, fraddl INT, toaddl INT,
+    fraddr INT, toaddr INT, strnum TEXT, cfcc2 TEXT, isalt TEXT, shape TEXT);
+INSERT INTO map_roads (fullname, fename, fraddl, toaddl, fraddr, toaddr, strnum, cfcc2, isalt, shape) VALUES
+    ('MAPLE RIDGE RD', 'MAPLE RIDGE', 100, 198, 101, 199, '100', 'A4', 'False', '-82.5100,40.1010,-82.5050,40.1010,-82.5000,40.1010'),
+    ('MAPLE RIDGE RD', 'MAPLE RIDGE', 200, 298, 201, 299, '200', 'A4', 'False', '-82.5000,40.1010,-82.4950,40.1010,-82.4900,40.1010'),
+    ('OAK ST', 'OAK', 1000, 1098, 1001, 1099, '1000', 'A4', 'False', '-82.5050,40.0950,-82.5050,40.1010,-82.5050,40.1150'),
+    ('ELM ST', 'ELM', 500, 598, 501, 599, '500', 'A4', 'False', '-82.4950,40.0950,-82.4950,40.1010,-82.4950,40.1100'),
+    ('PINE HILL DR', 'PINE HILL', 300, 498, 301, 499, '300', 'A4', 'False', '-82.5200,40.1110,-82.5050,40.1110'),
+    ('STATE RTE 7', 'STATE RTE 7', 0, 0, 0, 0, '0', 'A2', 'False', '-82.5200,40.1060,-82.4800,40.1060'),
+    ('I 99', 'I 99', 0, 0, 0, 0, '0', 'A1', 'False', '-82.5150,40.0900,-82.5150,40.1200'),
+    ('HOLLOW CREEK RD', 'HOLLOW CREEK', 2100, 2298, 2101, 2299, '2100', 'A4', 'False', '-82.6100,40.2020,-82.5950,40.2020'),
+    ('MILL RD', 'MILL', 10, 98, 11, 99, '10', 'A4', 'False', '-82.6020,40.1950,-82.6020,40.2100'),
+    ('PEBBLE CT', 'PEBBLE', 2, 98, 1, 99, '2', 'A4', 'False', '-82.7060,40.3030,-82.7000,40.3030'),
+    ('RIVER DR', 'RIVER', 100, 198, 101, 199, '100', 'A4', 'False', '-82.7030,40.2950,-82.7030,40.3100');
+CREATE TABLE map_grids (id INTEGER PRIMARY KEY, name TEXT COLLATE NOCASE, shape TEXT);
+INSERT INTO map_grids (name, shape) VALUES
+    ('N40W82A1', '-82.5025,40.1000,-82.5000,40.1000,-82.5000,40.1025,-82.5025,40.1025,-82.5025,40.1000'),
+    ('N40W82A2', '-82.5000,40.1000,-82.4975,40.1000,-82.4975,40.1025,-82.5000,40.1025,-82.5000,40.1000'),
+    ('N40W82A3', '-82.5125,40.1100,-82.5100,40.1100,-82.5100,40.1125,-82.5125,40.1125,-82.5125,40.1100'),
+    ('N40W82B1', '-82.6025,40.2000,-82.6000,40.2000,-82.6000,40.2025,-82.6025,40.2025,-82.6025,40.2000'),
+    ('N40W82C1', '-82.7050,40.3025,-82.7025,40.3025,-82.7025,40.3050,-82.7050,40.3050,-82.7050,40.3025');
+CREATE TABLE map_places (id INTEGER PRIMARY KEY, name TEXT COLLATE NOCASE, shape TEXT);
+INSERT INTO map_places (name, shape) VALUES
+    ('NORTHWOOD', '-82.5300,40.0900,-82.4700,40.0900,-82.4700,40.1300,-82.5300,40.1300,-82.5300,40.0900'),
+    ('FERNVALE', '-82.6200,40.1900,-82.5800,40.1900,-82.5800,40.2200,-82.6200,40.2200,-82.6200,40.1900'),
+    ('LAKEPORT', '-82.7200,40.2900,-82.6800,40.2900,-82.6800,40.3200,-82.7200,40.3200,-82.7200,40.2900');
+CREATE TABLE map_mcds (id INTEGER PRIMARY KEY, name TEXT COLLATE NOCASE, shape TEXT);
+INSERT INTO map_mcds (name, shape) VALUES
+    ('ALDER TWP', '-82.5500,40.0500,-82.4500,40.0500,-82.4500,40.1500,-82.5500,40.1500,-82.5500,40.0500');
+CREATE TABLE map_deci (id INTEGER PRIMARY KEY, name TEXT COLLATE NOCASE, shape TEXT);
+INSERT INTO map_deci (name, shape) VALUES ('NORTHWOOD', '-82.5000,40.1100'), ('FERNVALE', '-82.6000,40.2000'), ('LAKEPORT', '-82.7000,40.3000');
+CREATE TABLE map_parcel39001 (id INTEGER PRIMARY KEY, name TEXT COLLATE NOCASE, owner TEXT COLLATE NOCASE, class TEXT, shape TEXT);
+INSERT INTO map_parcel39001 (name, owner, class, shape) VALUES
+    ('P-1001', 'SAMPLE PAT', 'RES', '-82.5030,40.1012,-82.5020,40.1012,-82.5020,40.1020,-82.5030,40.1020,-82.5030,40.1012'),
+    ('P-1002', 'EXAMPLE PAVING LLC', 'COM', '-82.5020,40.1012,-82.5010,40.1012,-82.5010,40.1020,-82.5020,40.1020,-82.5020,40.1012');
+CREATE TABLE map_rrmp39001 (id INTEGER PRIMARY KEY, full_name TEXT COLLATE NOCASE, shape TEXT);
+INSERT INTO map_rrmp39001 (full_name, shape) VALUES ('MP 12.0', '-82.5080,40.0980'), ('MP 12.5', '-82.5040,40.0980');
+CREATE TABLE map_counties (state TEXT COLLATE NOCASE, county TEXT COLLATE NOCASE, top FLOAT, bottom FLOAT, left FLOAT, right FLOAT);
+INSERT INTO map_counties VALUES ('OH', 'ALDER', 40.15, 40.05, -82.55, -82.45), ('OH', 'BIRCH', 40.25, 40.15, -82.65, -82.55),
+    ('OH', 'CEDAR', 40.35, 40.25, -82.75, -82.65);
+
+-- Member notification areas (the map's member view): grids with their members, and drawn shapes.
+CREATE TABLE polygons (polygon INT, name TEXT COLLATE NOCASE, st TEXT, co TEXT, always_notify BIT, birth DATETIME, death DATETIME);
+INSERT INTO polygons VALUES (101, 'N40W82A1', '39', '001', 1, '2000-01-01 00:00:00', '2099-12-31 00:00:00'),
+    (102, 'N40W82A2', '39', '001', 1, '2000-01-01 00:00:00', '2099-12-31 00:00:00');
+CREATE TABLE polygon_members (polygon INT, gridlet INT, member_id INT);
+INSERT INTO polygon_members VALUES (101, 0, 1), (101, 0, 2), (102, 0, 2);
+CREATE TABLE shapes (polygon_id INT, name TEXT, member_id INT, long_min FLOAT, long_max FLOAT, lat_min FLOAT, lat_max FLOAT,
+    birth DATETIME, death DATETIME);
+INSERT INTO shapes VALUES (501, 'TLC FIBER, ROUTE 1', 3, -82.5040, -82.4990, 40.1005, 40.1015, '2000-01-01 00:00:00', '2099-12-31 00:00:00');
+CREATE TABLE shape_vertices (polygon_id INT, sequence INT,
+    lat1 FLOAT NOT NULL DEFAULT 0, long1 FLOAT NOT NULL DEFAULT 0, lat2 FLOAT NOT NULL DEFAULT 0, long2 FLOAT NOT NULL DEFAULT 0,
+    lat3 FLOAT NOT NULL DEFAULT 0, long3 FLOAT NOT NULL DEFAULT 0, lat4 FLOAT NOT NULL DEFAULT 0, long4 FLOAT NOT NULL DEFAULT 0,
+    lat5 FLOAT NOT NULL DEFAULT 0, long5 FLOAT NOT NULL DEFAULT 0, lat6 FLOAT NOT NULL DEFAULT 0, long6 FLOAT NOT NULL DEFAULT 0,
+    lat7 FLOAT NOT NULL DEFAULT 0, long7 FLOAT NOT NULL DEFAULT 0, lat8 FLOAT NOT NULL DEFAULT 0, long8 FLOAT NOT NULL DEFAULT 0,
+    lat9 FLOAT NOT NULL DEFAULT 0, long9 FLOAT NOT NULL DEFAULT 0);
+INSERT INTO shape_vertices (polygon_id, sequence, lat1, long1, lat2, long2, lat3, long3, lat4, long4) VALUES
+    (501, 1, 40.1005, -82.5040, 40.1005, -82.4990, 40.1015, -82.4990, 40.1015, -82.5040);

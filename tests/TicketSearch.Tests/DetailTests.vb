@@ -31,7 +31,7 @@ Public Class DetailTests
         Using server As New StandIn("VUPS")
             Using display As TicketSearch.FormTicketDisplay = StandIn.OpenTicket(StandIn.MainWindow(server.Login()), "A000000101", "00")
                 Dim tabs As TabControl = StandIn.Find(Of TabControl)(display, "TabControlTicket")
-                Assert.Equal({"Ticket", "Verifies", "Comments", "Members", "Grids", "Deliveries", "Responses"}, tabs.TabPages.Cast(Of TabPage).Select(Function(t) t.Text).ToArray())
+                Assert.Equal({"Ticket", "Verifies", "Comments", "Members", "Grids", "Deliveries", "Responses", "MAP"}, tabs.TabPages.Cast(Of TabPage).Select(Function(t) t.Text).ToArray())
                 Assert.Equal(3, StandIn.Find(Of ListView)(display, "ListViewMembers").Items.Count)
                 Assert.Equal(2, StandIn.Find(Of ListView)(display, "ListViewPolygons").Items.Count)
                 Assert.Equal(2, StandIn.Find(Of ListView)(display, "ListViewDeliveries").Items.Count)

@@ -1,0 +1,101 @@
+Imports TicketSearch.PolyMap
+
+' The ticket window's MAP tab against the stand-in's map layers, and the map's local tools.
+Public Class MapTests
+
+    ' The ticket window of A000000101 with its MAP tab opened (the first visit zooms to its grids).
+    Private Shared Function OpenMap(ByVal server As StandIn) As TicketSearch.FormTicketDisplay
+        Dim display As TicketSearch.FormTicketDisplay = StandIn.OpenTicket(StandIn.MainWindow(server.Login()), "A000000101", "00")
+        Dim tabs As TabControl = StandIn.Find(Of TabControl)(display, "TabControlTicket")
+        tabs.SelectedTab = tabs.TabPages.Cast(Of TabPage).Single(Function(t) t.Text = "MAP")
+        Return display
+    End Function
+
+    ' A click on the map at the pixel, as the user makes it.
+    Private Shared Sub ClickMap(ByVal display As TicketSearch.FormTicketDisplay, ByVal x As Integer, ByVal y As Integer)
+        Dim map As PictureBox = StandIn.Find(Of PictureBox)(display, "Map")
+        Cursor.Position = map.PointToScreen(New Drawing.Point(x, y))
+        GetType(TicketSearch.FormTicketDisplay).GetMethod("Map_Click", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(display, New Object() {map, EventArgs.Empty})
+    End Sub
+
+    <Fact>
+    Public Sub MapOpensOnTheTicketsGridsWithTheServersImage()
+        Using server As New StandIn(), display As TicketSearch.FormTicketDisplay = OpenMap(server)
+            Dim map As PictureBox = StandIn.Find(Of PictureBox)(display, "Map")
+            Assert.Equal(map.Size, map.Image.Size)
+            Assert.Equal("MARK BOTH SIDES OF MAPLE RIDGE RD FROM OAK ST TO ELM ST", StandIn.Find(Of TextBox)(display, "tktLocation").Text)
+            Dim coords As MapCoordinates = display.m_QMAP.m_MapCoords
+            Assert.Equal(2, display.m_QMAP.m_GridsSelected.Count)
+            For Each grid As MapPoly In display.m_QMAP.m_GridsSelected
+                Dim box As MapRect = grid.Extent()
+                Assert.InRange(box.Center.X, coords.Left, coords.Right)
+                Assert.InRange(box.Center.Y, coords.Bottom, coords.Top)
+            Next
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub FindStreetListsItsSegmentsAndIntersectionFindsTheCross()
+        Using server As New StandIn(), display As TicketSearch.FormTicketDisplay = OpenMap(server)
+            StandIn.Find(Of TextBox)(display, "Street").Text = "MAPLE RIDGE RD"
+            StandIn.Find(Of TextBox)(display, "Address").Text = "150"
+            StandIn.Find(Of TextBox)(display, "Cross").Text = "OAK ST"
+            StandIn.Find(Of Button)(display, "btnFindStreet").PerformClick()
+            Assert.Equal(2, StandIn.Find(Of ListBox)(display, "Streets").Items.Count)
+            Dim coords As MapCoordinates = display.m_QMAP.m_MapCoords
+            Assert.InRange(-82.5075, coords.Left, coords.Right)
+
+            StandIn.Click(display, "btnFindIntersect_Click")
+            Dim intersections As ListBox = StandIn.Find(Of ListBox)(display, "Intersections")
+            Assert.Equal(1, intersections.Items.Count)
+            Dim crossing As MapPoint = CType(display.m_QMAP.m_Intersection_Points(1), MapPoint)
+            Assert.Equal(-82.505, crossing.X, 4)
+            Assert.Equal(40.101, crossing.Y, 4)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub MembersOfTheGridsAndShapesInViewAreListed()
+        Using server As New StandIn(), display As TicketSearch.FormTicketDisplay = OpenMap(server)
+            Dim tools As TabControl = StandIn.Find(Of TabControl)(display, "TabControl1")
+            tools.SelectedTab = tools.TabPages.Cast(Of TabPage).Single(Function(t) t.Text = "M-Mbrs")
+            StandIn.Find(Of Button)(display, "btnGetMembers").PerformClick()
+            Dim codes As String() = StandIn.Find(Of ListView)(display, "lvMembers").Items.Cast(Of ListViewItem).Select(Function(i) i.Text).ToArray()
+            Assert.Contains("RBW01", codes)
+            Assert.Contains("NGE02", codes)
+            Assert.Contains("TLC03", codes)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub BullseyeRingsAndDistanceAreMeasuredInFeetAndMiles()
+        Using server As New StandIn(), display As TicketSearch.FormTicketDisplay = OpenMap(server)
+            StandIn.Find(Of Button)(display, "btnBullseye").PerformClick()
+            ClickMap(display, 200, 200)
+            Dim bullseye As MapPoly = CType(display.m_QMAP.m_Bullseye(1), MapPoly)
+            Assert.Equal(10, bullseye.Parts.Part.Length)
+            Dim outer As MapRect = bullseye.Parts.Part(9).Extent()
+            Assert.Equal(2000 / 5280, outer.HeightInMiles(), 2)
+
+            StandIn.Find(Of Button)(display, "btnDistance").PerformClick()
+            ClickMap(display, 100, 100)
+            ClickMap(display, 100, 300)
+            Dim coords As MapCoordinates = display.m_QMAP.m_MapCoords
+            Dim expected As Double = 200 * (coords.Top - coords.Bottom) / StandIn.Find(Of PictureBox)(display, "Map").Height * 69.05
+            Assert.Equal(expected, display.m_QMAP.m_DistanceDraw.LengthInMiles(), 2)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub LocalGridNamesRoundTripToTheCellHoldingThePoint()
+        Dim grids As New MapGrid()
+        Dim grid As Integer = grids.Get_Grid(-82.501, 40.101)
+        Dim name As String = grids.GridFormat(grid)
+        Assert.Equal(grid, grids.GridUnformat(name))
+        Dim cell As MapRect = grids.Get_Grid_Polygon(grid).Extent()
+        Assert.InRange(-82.501, cell.Left, cell.Right)
+        Assert.InRange(40.101, cell.Bottom, cell.Top)
+        Assert.Equal(1 / 240, cell.Top - cell.Bottom, 4)
+    End Sub
+
+End Class
