@@ -34,6 +34,8 @@ Public Class AppData
     Public m_szVersionOnServer As String = ""
     Public m_LOCAL_IP As New System.Collections.ArrayList(8)
     Public m_szDeliveries As String = String.Empty
+    ' The VGIN ortho map service (vgin_url in the server settings).
+    Public m_szVginUrl As String = "https://gismaps.virginia.gov/arcgis/services/VBMP2006_2007/MapServer"
     Public m_szLastError As String = ""
     Public m_bBilling_Logged As Boolean = False
     Public m_szBilling_CompanyName As String = ""
@@ -1897,6 +1899,8 @@ Public Class AppData
                         ' Only the part before the first comma is kept, so "A,B" keeps "A". A
                         ' leading comma sits at index 0, fails the > 0 test, and the whole
                         ' value is kept.
+                        Case "vgin_url"
+                            m_szVginUrl = szSplit(1)
                         Case "deliveries"
                             m_szDeliveries = szSplit(1)
                             If (m_szDeliveries.IndexOf(",") > 0) Then

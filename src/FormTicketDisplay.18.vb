@@ -381,7 +381,7 @@ InCurrentGrids:
         Try
 
             Dim oService As New gov.virginia.gismaps.VBMP2006_2007_MapServer
-            oService.Url = "https://gismaps.virginia.gov/arcgis/services/VBMP2006_2007/MapServer"
+            oService.Url = m_AppData.m_szVginUrl
             oService.Credentials = New System.Net.NetworkCredential("YOUR_USER_NAME", "YOUR_PASSWORD")
 
             Dim info As gov.virginia.gismaps.MapServerInfo

@@ -1,7 +1,7 @@
 ' Stand-in for the center's application server and the SQL Server behind it, which can't be had
 ' here. It answers the client's HTTP protocol on 127.0.0.1: the /Parsley clock, the encrypted
 ' commands on /LanletraRequest (getver, GetIni, time, sqlds, sqlbulk, the map's QMBulk and QMcmd,
-' see Map.vb) and the crash reports, and
+' see Map.vb), the crash reports and the VGIN map service (Vgin.vb), and
 ' runs the client's T-SQL on an in-memory SQLite database made from seed.sql (see TSql.vb).
 Imports System.Net
 Imports System.Reflection
@@ -15,6 +15,7 @@ Public Class Server
     Private m_Settings As String
     Private m_Thread As Thread
     Private m_Map As Map
+    Private Const VginPath As String = "/arcgis/services/VBMP2006_2007/MapServer"
 
     ' port: where to listen; exePath: the TicketSearch.exe whose version getver answers and
     ' which is served for download; center: the center name to report, or Nothing for the one
@@ -23,6 +24,7 @@ Public Class Server
         Dim folder As String = Path.GetDirectoryName(New Uri(GetType(Server).Assembly.CodeBase).LocalPath)
         m_ExePath = Path.GetFullPath(exePath)
         m_Settings = File.ReadAllText(Path.Combine(folder, "settings.ini"))
+        m_Settings = m_Settings.Replace("{port}", port.ToString())
         If Not String.IsNullOrEmpty(center) Then
             m_Settings = Regex.Replace(m_Settings, "(?m)^center=.*$", "center=" & center)
         End If
@@ -83,6 +85,9 @@ Public Class Server
             Reply(context, m_Map.Image(urlPath))
         ElseIf request.HttpMethod = "POST" AndAlso urlPath = "/LanletraRequest" Then
             Reply(context, Command(body))
+        ElseIf request.HttpMethod = "POST" AndAlso urlPath = VginPath Then
+            context.Response.ContentType = "text/xml; charset=utf-8"
+            Reply(context, Vgin.Answer(body))
         ElseIf request.HttpMethod = "POST" AndAlso urlPath.ToLower() = "/newtinweb/errorreport.nas" Then
             Execute("INSERT INTO error_reports (received, message) VALUES (datetime('now', 'localtime'), @p0)",
                     New String() {Web.HttpUtility.ParseQueryString(body)("msg")})

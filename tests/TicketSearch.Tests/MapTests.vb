@@ -98,4 +98,25 @@ Public Class MapTests
         Assert.Equal(1 / 240, cell.Top - cell.Bottom, 4)
     End Sub
 
+    <Fact>
+    Public Sub OrthoImageComesFromTheServersZoomAndVgin()
+        Using server As New StandIn(), display As TicketSearch.FormTicketDisplay = OpenMap(server)
+            Dim map As PictureBox = StandIn.Find(Of PictureBox)(display, "Map")
+            Dim coords As New MapCoordinates()
+            Dim ortho As Drawing.Image = Nothing
+            Assert.Equal("OK", display.m_AppData.m_Lanletra.QuickMrSidZoom("OH", "ALDER", 40.101, -82.501, "1000", map, coords, ortho))
+            Assert.Equal(New Drawing.Size(map.Width + 3, map.Height + 4), ortho.Size)
+            Assert.Equal(40.101, (coords.Top + coords.Bottom) / 2, 6)
+
+            ' Streets over the ortho, with the road shields (zoom 1 keeps the roads of the view few).
+            display.m_AppData.m_Lanletra.QuickMapZoom("OH", "ALDER", 40.101, -82.501, "500", map, display.m_QMAP.m_MapCoords)
+            StandIn.Find(Of CheckBox)(display, "cbOrthoStreets").Checked = True
+            Assert.Equal(map.Size, display.m_QMAP.m_OrthoStreets.Size)
+
+            StandIn.Click(display, "btnImageShowVGIN_Click")
+            Assert.True(display.m_QMAP.m_VginOrtho)
+            Assert.Equal(map.Size, display.m_QMAP.m_OrthoImage.Size)
+        End Using
+    End Sub
+
 End Class
