@@ -1,7 +1,8 @@
 ' Stand-in for the center's application server and the SQL Server behind it, which can't be had
 ' here. It answers the client's HTTP protocol on 127.0.0.1: the /Parsley clock, the encrypted
 ' commands on /LanletraRequest (getver, GetIni, time, sqlds, sqlbulk, the map's QMBulk and QMcmd,
-' see Map.vb), the crash reports and the VGIN map service (Vgin.vb), and
+' see Map.vb), the crash reports, the VGIN map service (Vgin.vb) and the voice recordings
+' (Voice.vb), and
 ' runs the client's T-SQL on an in-memory SQLite database made from seed.sql (see TSql.vb).
 Imports System.Net
 Imports System.Reflection
@@ -83,6 +84,10 @@ Public Class Server
             Reply(context, File.ReadAllBytes(m_ExePath))
         ElseIf request.HttpMethod = "GET" AndAlso m_Map.Image(urlPath) IsNot Nothing Then
             Reply(context, m_Map.Image(urlPath))
+        ElseIf request.HttpMethod = "GET" AndAlso urlPath.EndsWith(".wav") Then
+            Dim wav As Byte() = Voice.Recording(m_Db, urlPath)
+            If wav Is Nothing Then context.Response.StatusCode = 500
+            Reply(context, If(wav, Encoding.ASCII.GetBytes("No recording")))
         ElseIf request.HttpMethod = "POST" AndAlso urlPath = "/LanletraRequest" Then
             Reply(context, Command(body))
         ElseIf request.HttpMethod = "POST" AndAlso urlPath = VginPath Then

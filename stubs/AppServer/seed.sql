@@ -381,3 +381,8 @@ CREATE TABLE shape_vertices (polygon_id INT, sequence INT,
     lat9 FLOAT NOT NULL DEFAULT 0, long9 FLOAT NOT NULL DEFAULT 0);
 INSERT INTO shape_vertices (polygon_id, sequence, lat1, long1, lat2, long2, lat3, long3, lat4, long4) VALUES
     (501, 1, 40.1005, -82.5040, 40.1005, -82.4990, 40.1015, -82.4990, 40.1015, -82.5040);
+
+-- Calls that the voice-recording stand-in (Voice.vb) has a recording of, by the client's key
+-- "client_name:yyMMddHHmmss:client_secs": the call of A000000101 only.
+CREATE TABLE voice_recordings (recording_key TEXT, ticket TEXT);
+INSERT INTO voice_recordings SELECT client_name || ':' || substr(strftime('%Y%m%d%H%M%S', client_time), 3) || ':' || client_secs, ticket FROM Tickets WHERE id = 1;
