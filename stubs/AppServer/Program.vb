@@ -1,11 +1,12 @@
 ' Starts the application server stand-in (Server.vb):
-'   AppServer.exe <port> <path of TicketSearch.exe> [center]
+'   AppServer.exe <port> <path of TicketSearch.exe> [center] [long-term port]
 ' Where the exe has no TicketSearch.ini beside it, one is written that points it at this server.
+' With a long-term port, a second instance serves as the long-term storage server there.
 Module Program
 
     Sub Main(ByVal args() As String)
         If args.Length < 2 Then
-            Console.Error.WriteLine("usage: AppServer.exe <port> <path of TicketSearch.exe> [center]")
+            Console.Error.WriteLine("usage: AppServer.exe <port> <path of TicketSearch.exe> [center] [long-term port]")
             Environment.Exit(2)
         End If
         Dim port As Integer = Integer.Parse(args(0))
@@ -13,9 +14,16 @@ Module Program
         If Not File.Exists(ini) Then
             File.WriteAllText(ini, String.Format("web_host=http://127.0.0.1/ticketsearch{0}web_port={1}{0}", vbCrLf, port))
         End If
-        Dim server As New Server(port, args(1), If(args.Length > 2, args(2), Nothing))
+        Dim center As String = If(args.Length > 2 AndAlso args(2).Length > 0, args(2), Nothing)
+        Dim longTermPort As Integer = If(args.Length > 3, Integer.Parse(args(3)), 0)
+        Dim server As New Server(port, args(1), center, longTermPort)
         server.Start()
         Console.WriteLine("Application server stand-in on http://127.0.0.1:{0}/", port)
+        If longTermPort > 0 Then
+            Dim longTerm As New Server(longTermPort, args(1), center, 0, True)
+            longTerm.Start()
+            Console.WriteLine("Long-term storage server stand-in on http://127.0.0.1:{0}/", longTermPort)
+        End If
         Threading.Thread.Sleep(Threading.Timeout.Infinite)
     End Sub
 

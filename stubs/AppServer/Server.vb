@@ -16,27 +16,57 @@ Public Class Server
     Private m_Settings As String
     Private m_Thread As Thread
     Private m_Map As Map
+    Private m_YearFiles As New List(Of String)
+    Public Const LongTermBase As String = "TICKETS"
     Private Const VginPath As String = "/arcgis/services/VBMP2006_2007/MapServer"
 
     ' port: where to listen; exePath: the TicketSearch.exe whose version getver answers and
     ' which is served for download; center: the center name to report, or Nothing for the one
-    ' in settings.ini.
-    Public Sub New(ByVal port As Integer, ByVal exePath As String, ByVal center As String)
+    ' in settings.ini; longTermPort: the port of the long-term storage server that the settings
+    ' name, or 0 for none; longTerm: this instance is that long-term server, whose per-year
+    ' databases <LongTermBase>_YYYY hold the seed tickets moved back one and two years.
+    Public Sub New(ByVal port As Integer, ByVal exePath As String, ByVal center As String,
+                   Optional ByVal longTermPort As Integer = 0, Optional ByVal longTerm As Boolean = False)
         Dim folder As String = Path.GetDirectoryName(New Uri(GetType(Server).Assembly.CodeBase).LocalPath)
+        Dim seed As String = File.ReadAllText(Path.Combine(folder, "seed.sql"))
         m_ExePath = Path.GetFullPath(exePath)
         m_Settings = File.ReadAllText(Path.Combine(folder, "settings.ini"))
         m_Settings = m_Settings.Replace("{port}", port.ToString())
+        m_Settings = If(longTermPort = 0, Regex.Replace(m_Settings, "(?m)^.*\{lts\}.*$", ""), m_Settings.Replace("{lts}", longTermPort.ToString()))
         If Not String.IsNullOrEmpty(center) Then
             m_Settings = Regex.Replace(m_Settings, "(?m)^center=.*$", "center=" & center)
         End If
         m_Db = New SqliteConnection("Data Source=:memory:")
         m_Db.Open()
-        Using command As New SqliteCommand(File.ReadAllText(Path.Combine(folder, "seed.sql")), m_Db)
-            command.ExecuteNonQuery()
-        End Using
+        Execute(seed, New String() {})
+        If longTerm Then
+            For years As Integer = 1 To 2
+                Dim file As String = Path.GetTempFileName()
+                m_YearFiles.Add(file)
+                Using year As New SqliteConnection("Data Source=" & file)
+                    year.Open()
+                    Using command As New SqliteCommand(seed & YearsBack(years), year)
+                        command.ExecuteNonQuery()
+                    End Using
+                End Using
+                Execute(String.Format("ATTACH DATABASE @p0 AS [{0}_{1}]", LongTermBase, Now.Year - years), New String() {file})
+            Next
+        End If
         m_Map = New Map(m_Db)
         m_Listener.Prefixes.Add(String.Format("http://127.0.0.1:{0}/", port))
     End Sub
+
+    ' Moves the dates of the tickets and their records the given years back.
+    Private Shared Function YearsBack(ByVal years As Integer) As String
+        Dim sql As New StringBuilder()
+        For Each column As String In {"Tickets.completed", "Tickets.started", "Tickets.work_date", "Tickets.expires", "Tickets.original_date",
+                                      "Tickets.client_time", "Ticket_Deliveries.delivered", "Ticket_Responses.responded",
+                                      "Ticket_Verifies.verified", "Ticket_Verifies.completed", "Ticket_Appointments.appointment_date", "Ticket_Updates.updated"}
+            Dim parts() As String = column.Split("."c)
+            sql.AppendFormat(";UPDATE {0} SET {1} = datetime({1}, '-{2} years')", parts(0), parts(1), years)
+        Next
+        Return sql.ToString()
+    End Function
 
     Public Sub Start()
         m_Listener.Start()
@@ -49,6 +79,9 @@ Public Class Server
         m_Listener.Close()
         m_Thread.Join()
         m_Db.Close()
+        For Each file As String In m_YearFiles
+            IO.File.Delete(file)
+        Next
     End Sub
 
     ' One request at a time, so the database connection is never shared between threads.
@@ -124,7 +157,7 @@ Public Class Server
             Case "getver"
                 Return AssemblyName.GetAssemblyName(m_ExePath).Version.ToString()
             Case "getini"
-                Return m_Settings
+                Return If(argument = "DB=", "DB=" & LongTermBase, m_Settings)
             Case "time"
                 Return Now.ToString("yyyy-MM-dd HH:mm:ss")
             Case "sqlds", "sqlbulk"
@@ -181,6 +214,16 @@ Public Class Server
                 Execute("INSERT INTO ticketsearch_log (logged, procedure_name, account, arguments) VALUES (datetime('now', 'localtime'), @p0, @p1, @p2)",
                         New String() {name, args(0), String.Join(";", args.ToArray())})
                 Return Run("SELECT 1 AS result", New String() {})
+            Case "ticketsearch_emaildelivery"
+                ' user, database, e-mail, company, contact, tickets in 13-character cells.
+                Dim count As Integer = 0
+                For cell As Integer = 0 To args(5).Length - 1 Step 13
+                    Dim ticket As String = args(5).Substring(cell, Math.Min(13, args(5).Length - cell))
+                    Execute("INSERT INTO email_deliveries (queued, account, db, email, company, contact, ticket, revision) VALUES (datetime('now', 'localtime'), @p0, @p1, @p2, @p3, @p4, @p5, @p6)",
+                            New String() {args(0), args(1), args(2), args(3), args(4), ticket.Substring(0, Math.Min(10, ticket.Length)).Trim(), If(ticket.Length > 10, ticket.Substring(10).Trim(), "")})
+                    count += 1
+                Next
+                Return Run("SELECT 1 AS result_code, @p0 AS result_text, @p1 AS count_deliv", New String() {"Queued", count.ToString()})
             Case Else
                 Throw New Exception("Unknown procedure " & name)
         End Select

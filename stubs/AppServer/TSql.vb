@@ -31,13 +31,24 @@ Public Module TSql
         Dim s As String = statement.Trim()
         Const I As RegexOptions = RegexOptions.IgnoreCase
 
-        ' Catalogue: the tables ("Table") and the indexes ("Table.Index") of the database.
+        ' Catalogue: the databases of the long-term server, and the tables ("Table") and the
+        ' indexes ("Table.Index") of a database, [db].. in front of them for another database.
+        If Regex.IsMatch(s, "\bsysdatabases\b", I) Then
+            Return "SELECT name FROM pragma_database_list WHERE name NOT IN ('main', 'temp') ORDER BY name"
+        End If
+        Dim db As String = Regex.Match(s, "\[(\w+)\]\.\.\[?sys(?:objects|indexes)", I).Groups(1).Value
+        Dim prefix As String = If(db.Length > 0, "'[" & db & "]..' || ", "")
+        Dim catalogue As String = If(db.Length > 0, "[" & db & "].sqlite_master", "sqlite_master")
         If Regex.IsMatch(s, "\bsysindexes\b", I) Then
-            Return "SELECT tbl_name || '.' || name AS index_name FROM sqlite_master WHERE type = 'index' AND name NOT LIKE 'sqlite%' ORDER BY index_name"
+            Return If(db.Length > 0, "SELECT " & prefix & "tbl_name AS table_name, name AS index_name", "SELECT tbl_name || '.' || name AS index_name") &
+                " FROM " & catalogue & " WHERE type = 'index' AND name NOT LIKE 'sqlite%' ORDER BY " & If(db.Length > 0, "1, 2", "1")
         End If
         If Regex.IsMatch(s, "\bsysobjects\b", I) Then
-            Return "SELECT name FROM sqlite_master WHERE type = 'table' ORDER BY name"
+            Return "SELECT " & prefix & "name AS name FROM " & catalogue & " WHERE type = 'table' ORDER BY name"
         End If
+
+        ' [db]..[table] is the table of an attached database.
+        s = s.Replace("]..", "].")
 
         ' Table hints: WITH (NOLOCK INDEX([completed])) and the old form (nolock,index=x).
         s = Regex.Replace(s, "\s+WITH\s*\((?:[^()]|\([^()]*\))*\)", "", I)

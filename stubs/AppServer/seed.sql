@@ -386,3 +386,8 @@ INSERT INTO shape_vertices (polygon_id, sequence, lat1, long1, lat2, long2, lat3
 -- "client_name:yyMMddHHmmss:client_secs": the call of A000000101 only.
 CREATE TABLE voice_recordings (recording_key TEXT, ticket TEXT);
 INSERT INTO voice_recordings SELECT client_name || ':' || substr(strftime('%Y%m%d%H%M%S', client_time), 3) || ':' || client_secs, ticket FROM Tickets WHERE id = 1;
+
+-- The long-term storage server's settings (retention in years) and its e-mail delivery queue.
+CREATE TABLE System_Variables (name TEXT COLLATE NOCASE, value TEXT);
+INSERT INTO System_Variables VALUES ('LONGTERM_RETENTION', '3');
+CREATE TABLE email_deliveries (queued DATETIME, account TEXT, db TEXT, email TEXT, company TEXT, contact TEXT, ticket TEXT, revision TEXT);

@@ -4,10 +4,19 @@ Public Class StandIn
 
     Public ReadOnly Server As AppServer.Server
     Public ReadOnly Port As Integer
+    ' The long-term storage server, where asked for.
+    Public ReadOnly LongTerm As AppServer.Server
+    Public ReadOnly LongTermPort As Integer
 
-    Public Sub New(Optional ByVal center As String = Nothing)
+    Public Sub New(Optional ByVal center As String = Nothing, Optional ByVal withLongTerm As Boolean = False)
+        Dim exe As String = GetType(TicketSearch.Form1).Assembly.Location
+        If withLongTerm Then
+            LongTermPort = FreePort()
+            LongTerm = New AppServer.Server(LongTermPort, exe, center, 0, True)
+            LongTerm.Start()
+        End If
         Port = FreePort()
-        Server = New AppServer.Server(Port, GetType(TicketSearch.Form1).Assembly.Location, center)
+        Server = New AppServer.Server(Port, exe, center, LongTermPort)
         Server.Start()
     End Sub
 
@@ -43,12 +52,17 @@ Public Class StandIn
 
     ' The ticket window that Form1's DETAILS opens for the ticket, loaded (shown) and ready.
     Public Shared Function OpenTicket(ByVal main As TicketSearch.Form1, ByVal ticket As String, ByVal revision As String) As TicketSearch.FormTicketDisplay
-        Dim row As DataRow = main.m_AppData.m_Lanletra.GetSqlDs(String.Format(
-            "SELECT [id], [ticket], [revision], [original_ticket] FROM [Tickets] WHERE [ticket] = '{0}' AND [revision] = '{1}'", ticket, revision)).Tables(0).Rows(0)
+        Return OpenTicket(main, main.m_AppData.m_Lanletra.GetSqlDs(String.Format(
+            "SELECT [id], [ticket], [revision], [original_ticket] FROM [Tickets] WHERE [ticket] = '{0}' AND [revision] = '{1}'", ticket, revision)).Tables(0).Rows(0))
+    End Function
+
+    ' The same for a row of the main window's list.
+    Public Shared Function OpenTicket(ByVal main As TicketSearch.Form1, ByVal row As DataRow) As TicketSearch.FormTicketDisplay
         Dim load As Reflection.MethodInfo = GetType(TicketSearch.Form1).GetMethod("LOAD_TICKET_DATA", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
         Dim display As New TicketSearch.FormTicketDisplay()
         display.m_AppData = main.m_AppData
         display.m_TicketData = CType(load.Invoke(main, New Object() {row}), TicketSearch.CTicketData)
+        If main.m_AppData.DataSource = TicketSearch.AppData.SearchDataSource.LongTermServer Then display.m_szLTSDB = String.Format("[{0}]..", main.m_SearchCriteria.m_szDatabase)
         display.Show()
         Return display
     End Function
@@ -120,6 +134,7 @@ Public Class StandIn
 
     Public Sub Dispose() Implements IDisposable.Dispose
         Server.Stop()
+        If LongTerm IsNot Nothing Then LongTerm.Stop()
     End Sub
 
     ' The client keeps its port in a Short, so the port is taken below 32768.
