@@ -2,9 +2,21 @@
 '   AppServer.exe <port> <path of TicketSearch.exe> [center] [long-term port]
 ' Where the exe has no TicketSearch.ini beside it, one is written that points it at this server.
 ' With a long-term port, a second instance serves as the long-term storage server there.
+'   AppServer.exe --link <port> <path of TicketSearch.exe> <account> <password>
+' prints the link of the center's web login page that starts the program against the stand-in
+' on that port, for a user whose password checks.
 Module Program
 
     Sub Main(ByVal args() As String)
+        If args.Length = 5 AndAlso args(0) = "--link" Then
+            Dim link As String = New Server(Integer.Parse(args(1)), args(2), Nothing).Link(args(3), args(4), Now)
+            If link Is Nothing Then
+                Console.Error.WriteLine("Invalid account or password")
+                Environment.Exit(1)
+            End If
+            Console.WriteLine(link)
+            Return
+        End If
         If args.Length < 2 Then
             Console.Error.WriteLine("usage: AppServer.exe <port> <path of TicketSearch.exe> [center] [long-term port]")
             Environment.Exit(2)

@@ -17,6 +17,7 @@ Public Class Server
     Private m_Thread As Thread
     Private m_Map As Map
     Private m_YearFiles As New List(Of String)
+    Private m_Port As Integer
     Public Const LongTermBase As String = "TICKETS"
     Private Const VginPath As String = "/arcgis/services/VBMP2006_2007/MapServer"
 
@@ -30,6 +31,7 @@ Public Class Server
         Dim folder As String = Path.GetDirectoryName(New Uri(GetType(Server).Assembly.CodeBase).LocalPath)
         Dim seed As String = File.ReadAllText(Path.Combine(folder, "seed.sql"))
         m_ExePath = Path.GetFullPath(exePath)
+        m_Port = port
         m_Settings = File.ReadAllText(Path.Combine(folder, "settings.ini"))
         m_Settings = m_Settings.Replace("{port}", port.ToString())
         m_Settings = If(longTermPort = 0, Regex.Replace(m_Settings, "(?m)^.*\{lts\}.*$", ""), m_Settings.Replace("{lts}", longTermPort.ToString()))
@@ -162,6 +164,8 @@ Public Class Server
                 Return Now.ToString("yyyy-MM-dd HH:mm:ss")
             Case "sqlds", "sqlbulk"
                 Return Query(argument)
+            Case "delivery"
+                Return Delivery(argument.Split(New Char() {";"c}, 5)(4))
             Case "qmbulk"
                 Return m_Map.Bulk(argument)
             Case "qmcmd"
@@ -169,6 +173,35 @@ Public Class Server
             Case Else
                 Return "ERR - Unknown command: " & fields(3)
         End Select
+    End Function
+
+    ' The link of the center's web login page that starts the program for a user whose password
+    ' checks: <url>?<hex of key + Crypto.f(key, "host,port,account,password,login time,exe")>#.
+    ' Nothing for a wrong password. made is the login time.
+    Public Function Link(ByVal account As String, ByVal password As String, ByVal made As Date) As String
+        If Not LoggedIn(account, password) Then Return Nothing
+        Dim key As String = Crypto.Password(6)
+        Dim fields As String = String.Join(",", New String() {"127.0.0.1", m_Port.ToString(), account, password, made.ToString(), Path.GetFileName(m_ExePath)})
+        Return String.Format("http://127.0.0.1:{0}/ticketsearch/{1}?{2}#", m_Port, Path.GetFileName(m_ExePath), Crypto.HexEncode(key & Crypto.f(key, True, fields)))
+    End Function
+
+    ' The delivery system's transcript of RECALL TKT <ticket>-<revision> FMT 2: the echoed
+    ' command, a header line and the seed ticket's text.
+    Private Function Delivery(ByVal command As String) As String
+        Dim recall As Match = Regex.Match(command, "^RECALL TKT (\S+)-(\S+) FMT 2$")
+        If Not recall.Success Then Return "ERR - Unknown delivery command: " & command
+        Dim tickets As DataTable = Run("SELECT * FROM Tickets WHERE ticket = @p0 AND revision = @p1", New String() {recall.Groups(1).Value, recall.Groups(2).Value})
+        If tickets.Rows.Count = 0 Then Return "ERR - No such ticket: " & recall.Groups(1).Value
+        With tickets.Rows(0)
+            ' The echoed command ends with one character before the transcript.
+            Return command & vbLf & String.Join(vbCrLf, New String() {
+                String.Format("MBRCOD 00001 STANDIN {0:yyyy/MM/dd HH:mm} {1} {2} {3} {4} {5}", .Item("completed"), .Item("ticket"), .Item("priority"), .Item("type"), .Item("revision"), .Item("category")),
+                "Company: " & CStr(.Item("name")),
+                "County: " & CStr(.Item("county")) & "  Place: " & CStr(.Item("place")),
+                "Street: " & CStr(.Item("st_from_address")) & " " & CStr(.Item("street")),
+                "Location: " & CStr(.Item("location")),
+                "* "})
+        End With
     End Function
 
     Private Function LoggedIn(ByVal account As String, ByVal password As String) As Boolean

@@ -6,6 +6,7 @@ CREATE TABLE Users (account TEXT PRIMARY KEY COLLATE NOCASE, password TEXT NOT N
     ingroup TEXT NOT NULL COLLATE NOCASE, phone TEXT NOT NULL, company TEXT NOT NULL COLLATE NOCASE);
 INSERT INTO Users VALUES ('admin', 'admin', '000', 'Administrator', '5550100100', 'Example One-Call Center');
 INSERT INTO Users VALUES ('oper1', 'oper1', '001', 'Operator', '5550100101', 'Example One-Call Center');
+INSERT INTO Users VALUES ('CMS', 'cms', '002', 'Operator', '5550100103', 'Example One-Call Center');
 INSERT INTO Users VALUES ('mbruser', 'mbruser', 'WEB', 'Member', '5550100102', 'Riverbend Water Co');
 
 CREATE TABLE User_Members (account TEXT NOT NULL COLLATE NOCASE, member_id INT NOT NULL);
