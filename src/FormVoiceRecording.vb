@@ -140,7 +140,8 @@ Public Class FormVoiceRecording
                             Dim nPercent As Integer = CInt(100.0 * (CDbl(nOffset) / CDbl(nLength)))
                             If nPercent < 0 Then nPercent = 0
                             If nPercent > 100 Then nPercent = 100
-                            ProgressBar1.Value = nPercent
+                            ' The bar belongs to the UI thread, so the value is handed to it.
+                            Me.BeginInvoke(New Action(Of Integer)(Sub(p) ProgressBar1.Value = p), nPercent)
                         End If
                     Loop While nLength < 0 OrElse nOffset < nLength
 

@@ -21,7 +21,6 @@ Public Class Sound
     Public Shared Sub PlayStop(ByVal flags As Integer)
         If m_Player IsNot Nothing Then
             m_Player.Stop()
-            m_Player.Dispose()
             m_Player = Nothing
         End If
     End Sub
