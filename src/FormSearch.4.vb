@@ -468,8 +468,8 @@ Partial Public Class FormSearch
             End If
         End If
 
-        'user must enter at least 1 Output Column
-        If SearchCriteria.m_COLUMNS.Count = 0 Then
+        'user must check at least 1 Output Column (ticket and revision are always added to the criteria)
+        If Me.ListViewColumns.CheckedItems.Count = 0 Then
             MsgBox("No Output Columns specified for search.  Specify one or more output columns.", MsgBoxStyle.Exclamation)
             Return False
         End If

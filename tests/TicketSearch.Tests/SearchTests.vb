@@ -96,6 +96,7 @@ Public Class SearchTests
             For Each fill As Action(Of TicketSearch.FormSearch) In {
                     Sub(f) FromDaysAgo(f, 40),
                     Sub(f) StandIn.Find(Of DateTimePicker)(f, "DateTimePicker_Completed_FROM").Value = Today.AddDays(2),
+                    Sub(f) StandIn.Click(f, "LinkLabel_Columns_Check_None_LinkClicked"),
                     Sub(f) FromDaysAgo(f, 3)}
                 Dim main As TicketSearch.Form1 = StandIn.MainWindow(app)
                 refusals.Add(String.Join("|", Search(main, fill).ToArray()))
@@ -103,7 +104,8 @@ Public Class SearchTests
             Next
             Assert.Contains("Maximum range of 31 days exceeded", refusals(0))
             Assert.Contains("From Date is later than the To Date", refusals(1))
-            Assert.Contains("at least one search criteria", refusals(2))
+            Assert.Contains("No Output Columns specified", refusals(2))
+            Assert.Contains("at least one search criteria", refusals(3))
         End Using
     End Sub
 
