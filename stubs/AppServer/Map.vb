@@ -4,17 +4,17 @@
 ' image of the asked size and answers the bounds that the asked centre, altitude and size give.
 Imports System.Drawing
 Imports System.Globalization
-Imports Mono.Data.Sqlite
 
 Public Class Map
-    Private m_Db As SqliteConnection
+    Private m_Run As Func(Of String, String(), DataTable)
     Private m_Images As New Dictionary(Of String, Byte())
 
     ' Metres of the view's height (the altitude the client asks for) for each degree of latitude.
     Private Const MetresPerDegree As Double = 111320
 
-    Public Sub New(ByVal db As SqliteConnection)
-        m_Db = db
+    ' run: the server's query with its parameters @p0, @p1...
+    Public Sub New(ByVal run As Func(Of String, String(), DataTable))
+        m_Run = run
     End Sub
 
     ' The images that zoom answered, by the path it named.
@@ -30,7 +30,7 @@ Public Class Map
         Dim a() As String = argument.Split(";"c)
         Dim verb As String = a(0).ToLower()
         Dim table As String = "map_" & a(3).ToLower()
-        If Not Regex.IsMatch(table, "^\w+$") OrElse Query("SELECT name FROM sqlite_master WHERE type = 'table' AND name = @p0", table).Rows.Count = 0 Then
+        If Not Regex.IsMatch(table, "^\w+$") OrElse m_Run("SELECT name FROM sqlite_master WHERE type = 'table' AND name = @p0", New String() {table}).Rows.Count = 0 Then
             Return "ERR - Layer not found: " & a(3)
         End If
         Dim fields As New List(Of String)(a(4).Split(New Char() {":"c}, StringSplitOptions.RemoveEmptyEntries))
@@ -56,7 +56,7 @@ Public Class Map
             String.Concat(fields.Select(Function(f) ", " & f).ToArray()), table,
             If(parts.Groups(1).Value.Trim().Length > 0, " WHERE " & parts.Groups(1).Value, ""), parts.Groups(2).Value)
         Dim records As New List(Of String)
-        For Each row As DataRow In Query(sql, pattern).Rows
+        For Each row As DataRow In m_Run(sql, If(pattern Is Nothing, New String() {}, New String() {pattern})).Rows
             If box IsNot Nothing AndAlso Not Overlap(box, Bounds(CStr(row("shape")).Split(","c, ":"c).Select(Function(v) Number(v)).ToArray())) Then Continue For
             Dim label As New List(Of String)
             If withId Then label.Add(CStr(row("id")))
@@ -74,7 +74,7 @@ Public Class Map
         Dim width As Integer = Integer.Parse(a(1)), height As Integer = Integer.Parse(a(2))
         Dim lat As Double = Number(a(5)), lon As Double = Number(a(6)), altitude As Double = Number(a(7))
         If altitude = -1 Then
-            Dim county As DataTable = Query("SELECT top, bottom, left, right FROM map_counties WHERE state = @p0 AND county = @p1", a(3), a(4))
+            Dim county As DataTable = m_Run("SELECT top, bottom, left, right FROM map_counties WHERE state = @p0 AND county = @p1", New String() {a(3), a(4)})
             If county.Rows.Count = 0 Then Return "ERR - County not found: " & a(4)
             With county.Rows(0)
                 lat = (CDbl(.Item("top")) + CDbl(.Item("bottom"))) / 2
@@ -109,17 +109,6 @@ Public Class Map
 
     Private Shared Function Number(ByVal text As String) As Double
         Return Double.Parse(text, CultureInfo.CurrentCulture)
-    End Function
-
-    Private Function Query(ByVal sql As String, ParamArray values() As String) As DataTable
-        Dim table As New DataTable()
-        Using command As New SqliteCommand(sql, m_Db), adapter As New SqliteDataAdapter(command)
-            For i As Integer = 0 To values.Length - 1
-                If values(i) IsNot Nothing Then command.Parameters.AddWithValue("@p" & i, values(i))
-            Next
-            adapter.Fill(table)
-        End Using
-        Return table
     End Function
 
 End Class

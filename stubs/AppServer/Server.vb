@@ -54,7 +54,7 @@ Public Class Server
                 Execute(String.Format("ATTACH DATABASE @p0 AS [{0}_{1}]", LongTermBase, Now.Year - years), New String() {file})
             Next
         End If
-        m_Map = New Map(m_Db)
+        m_Map = New Map(AddressOf Run)
         m_Listener.Prefixes.Add(String.Format("http://127.0.0.1:{0}/", port))
     End Sub
 
@@ -120,7 +120,7 @@ Public Class Server
         ElseIf request.HttpMethod = "GET" AndAlso m_Map.Image(urlPath) IsNot Nothing Then
             Reply(context, m_Map.Image(urlPath))
         ElseIf request.HttpMethod = "GET" AndAlso urlPath.EndsWith(".wav") Then
-            Dim wav As Byte() = Voice.Recording(m_Db, urlPath)
+            Dim wav As Byte() = Voice.Recording(AddressOf Run, urlPath)
             If wav Is Nothing Then context.Response.StatusCode = 500
             Reply(context, If(wav, Encoding.ASCII.GetBytes("No recording")))
         ElseIf request.HttpMethod = "POST" AndAlso urlPath = "/LanletraRequest" Then

@@ -4,7 +4,8 @@
 ' HTTP 500 for any other.
 Public Module Voice
 
-    Public Function Recording(ByVal db As Mono.Data.Sqlite.SqliteConnection, ByVal urlPath As String) As Byte()
+    ' run: the server's query with its parameters @p0, @p1...
+    Public Function Recording(ByVal run As Func(Of String, String(), DataTable), ByVal urlPath As String) As Byte()
         Dim parts As Match = Regex.Match(urlPath, "^/(.+)/([^/]+)\.wav$")
         If Not parts.Success Then Return Nothing
         Dim key As String
@@ -13,11 +14,7 @@ Public Module Voice
         Catch ex As FormatException
             Return Nothing
         End Try
-        Using command As New Mono.Data.Sqlite.SqliteCommand("SELECT COUNT(*) FROM voice_recordings WHERE recording_key = @p0 AND ticket = @p1", db)
-            command.Parameters.AddWithValue("@p0", key)
-            command.Parameters.AddWithValue("@p1", parts.Groups(2).Value)
-            If CLng(command.ExecuteScalar()) = 0 Then Return Nothing
-        End Using
+        If run("SELECT ticket FROM voice_recordings WHERE recording_key = @p0 AND ticket = @p1", New String() {key, parts.Groups(2).Value}).Rows.Count = 0 Then Return Nothing
         Return Tone(Integer.Parse(key.Substring(key.LastIndexOf(":") + 1)))
     End Function
 

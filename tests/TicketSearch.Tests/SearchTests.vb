@@ -78,12 +78,7 @@ Public Class SearchTests
     <Fact>
     Public Sub UserLimitedToItsMembersSeesOnlyTheirTickets()
         Using server As New StandIn()
-            Dim main As TicketSearch.Form1 = StandIn.MainWindow(server.Login("mbruser", "mbruser"))
-            Search(main,
-                Sub(f)
-                    FromDaysAgo(f, 5)
-                    StandIn.Find(Of ComboBox)(f, "ComboBox_TicketCategory").Text = "LREQ"
-                End Sub)
+            Dim main As TicketSearch.Form1 = ToolsTests.Listing(server, "mbruser", "mbruser")
             Assert.Equal("A000000101,A000000103", Listed(main))
         End Using
     End Sub
@@ -172,11 +167,7 @@ Public Class SearchTests
     <Fact>
     Public Sub ListSortsByColumnAndSelectsAllWithCtrlA()
         Using server As New StandIn()
-            Dim main As TicketSearch.Form1 = StandIn.MainWindow(server.Login())
-            Search(main, Sub(f)
-                             FromDaysAgo(f, 5)
-                             StandIn.Find(Of ComboBox)(f, "ComboBox_TicketCategory").Text = "LREQ"
-                         End Sub)
+            Dim main As TicketSearch.Form1 = ToolsTests.Listing(server)
             Dim list As ListView = StandIn.Find(Of ListView)(main, "ListViewTickets")
             Dim click As Reflection.MethodInfo = GetType(TicketSearch.Form1).GetMethod("ListViewTickets_ColumnClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
             Assert.Equal({"A000000101", "A000000102", "A000000103"}, list.Items.Cast(Of ListViewItem).Select(Function(i) i.Text).ToArray())

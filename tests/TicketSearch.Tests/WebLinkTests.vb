@@ -32,11 +32,7 @@ Public Class WebLinkTests
         Directory.CreateDirectory(folder)
         Dim previous As String = Environment.CurrentDirectory
         Using server As New StandIn()
-            Dim main As TicketSearch.Form1 = StandIn.MainWindow(server.Login("CMS", "cms"))
-            SearchTests.Search(main, Sub(f)
-                                         SearchTests.FromDaysAgo(f, 5)
-                                         StandIn.Find(Of ComboBox)(f, "ComboBox_TicketCategory").Text = "LREQ"
-                                     End Sub)
+            Dim main As TicketSearch.Form1 = ToolsTests.Listing(server, "CMS", "cms")
             Dim list As ListView = StandIn.Find(Of ListView)(main, "ListViewTickets")
             list.Items(0).Selected = True
             list.Items(2).Selected = True
