@@ -226,7 +226,6 @@ Public Class Form1
     Private Sub Form1_Closing(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles MyBase.Closing
         Call HELPER_SaveListViewTicketsColumnOrder()
 
-        Application.Exit()
         End
     End Sub
 

@@ -241,7 +241,7 @@ TRYAGAIN:
             End
         End If
 
-        Dim ver As String = GetCommand("time")
+        Dim ver As String = GetCommand("time", False)
         If ver.Length < 3 OrElse ver.Substring(0, 3).ToUpper() = "ERR" Then
             Return ver
         End If

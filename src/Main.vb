@@ -148,7 +148,7 @@ Module Main
                 port = args(1)
                 Account = args(2)  ' save the account now
             Else    ' started without command line (parameter)
-                Dim iniFile As String = Windows.Forms.Application.ExecutablePath.ToLower.Replace(".exe", ".ini")
+                Dim iniFile As String = Path.ChangeExtension(Windows.Forms.Application.ExecutablePath, ".ini")
                 Dim sr As New StreamReader(iniFile, True)
                 While sr.Peek >= 0
                     Dim L As String = sr.ReadLine.ToLower

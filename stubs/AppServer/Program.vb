@@ -4,17 +4,12 @@
 ' With a long-term port, a second instance serves as the long-term storage server there.
 '   AppServer.exe --link <port> <path of TicketSearch.exe> <account> <password>
 ' prints the link of the center's web login page that starts the program against the stand-in
-' on that port, for a user whose password checks.
+' on that port with that account and password.
 Module Program
 
     Sub Main(ByVal args() As String)
         If args.Length = 5 AndAlso args(0) = "--link" Then
-            Dim link As String = New Server(Integer.Parse(args(1)), args(2), Nothing).Link(args(3), args(4), Now)
-            If link Is Nothing Then
-                Console.Error.WriteLine("Invalid account or password")
-                Environment.Exit(1)
-            End If
-            Console.WriteLine(link)
+            Console.WriteLine(New Server(Integer.Parse(args(1)), args(2), Nothing).Link(args(3), args(4), Now))
             Return
         End If
         If args.Length < 2 Then

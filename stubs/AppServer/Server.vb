@@ -175,11 +175,10 @@ Public Class Server
         End Select
     End Function
 
-    ' The link of the center's web login page that starts the program for a user whose password
-    ' checks: <url>?<hex of key + Crypto.f(key, "host,port,account,password,login time,exe")>#.
-    ' Nothing for a wrong password. made is the login time.
+    ' The link of the center's web login page that starts the program with the given account and
+    ' password, which the program then checks with this server:
+    ' <url>?<hex of key + Crypto.f(key, "host,port,account,password,login time,exe")>#. made is the login time.
     Public Function Link(ByVal account As String, ByVal password As String, ByVal made As Date) As String
-        If Not LoggedIn(account, password) Then Return Nothing
         Dim key As String = Crypto.Password(6)
         Dim fields As String = String.Join(",", New String() {"127.0.0.1", m_Port.ToString(), account, password, made.ToString(), Path.GetFileName(m_ExePath)})
         Return String.Format("http://127.0.0.1:{0}/ticketsearch/{1}?{2}#", m_Port, Path.GetFileName(m_ExePath), Crypto.HexEncode(key & Crypto.f(key, True, fields)))

@@ -132,6 +132,62 @@ Public Class StandIn
         Return CType(form.Controls.Find(name, True)(0), T)
     End Function
 
+    ' The program started as a user starts it (mono TicketSearch.exe [argument]), with its column
+    ' layout in dataHome. monoOptions go before the exe; each line of its output, where asked
+    ' for, is handed to output as it is written.
+    Public Shared Function Program(ByVal argument As String, ByVal dataHome As String, Optional ByVal monoOptions As String = "",
+                                   Optional ByVal output As DataReceivedEventHandler = Nothing) As Process
+        Dim start As New ProcessStartInfo("stdbuf", String.Format("-oL mono {0} ""{1}"" {2}", monoOptions, New Uri(GetType(TicketSearch.Form1).Assembly.CodeBase).LocalPath,
+                                                                If(argument Is Nothing, "", """" & argument & """"))) With {.UseShellExecute = False, .RedirectStandardOutput = output IsNot Nothing}
+        start.EnvironmentVariables("XDG_DATA_HOME") = dataHome
+        Dim started As Process = Process.Start(start)
+        If output IsNot Nothing Then
+            AddHandler started.OutputDataReceived, output
+            started.BeginOutputReadLine()
+        End If
+        Return started
+    End Function
+
+    ' The X window of another process whose title matches the pattern, once it is there (xdotool).
+    Public Shared Function Window(ByVal titlePattern As String) As String
+        Using search As Process = Process.Start(New ProcessStartInfo("timeout", "60 xdotool search --sync --name """ & titlePattern & """") With {.UseShellExecute = False, .RedirectStandardOutput = True})
+            Return search.StandardOutput.ReadLine()
+        End Using
+    End Function
+
+    ' Presses a key (xdotool's name for it) in a window of another process.
+    Public Shared Sub Key(ByVal window As String, ByVal name As String)
+        Process.Start(New ProcessStartInfo("xdotool", String.Format("key --window {0} {1}", window, name)) With {.UseShellExecute = False}).WaitForExit()
+    End Sub
+
+    <Runtime.InteropServices.StructLayout(Runtime.InteropServices.LayoutKind.Sequential, Size:=192)>
+    Private Structure XClientMessageEvent
+        Public type As Integer
+        Public serial As IntPtr
+        Public send_event As Integer
+        Public display As IntPtr
+        Public window As IntPtr
+        Public message_type As IntPtr
+        Public format As Integer
+        Public data0 As IntPtr
+    End Structure
+
+    Private Declare Function XOpenDisplay Lib "libX11.so.6" (ByVal name As IntPtr) As IntPtr
+    Private Declare Function XInternAtom Lib "libX11.so.6" (ByVal display As IntPtr, ByVal name As String, ByVal onlyIfExists As Boolean) As IntPtr
+    Private Declare Function XSendEvent Lib "libX11.so.6" (ByVal display As IntPtr, ByVal window As IntPtr, ByVal propagate As Boolean, ByVal mask As IntPtr, ByRef message As XClientMessageEvent) As Integer
+    Private Declare Function XCloseDisplay Lib "libX11.so.6" (ByVal display As IntPtr) As Integer
+
+    ' Closes a window of another process as a window manager's close box does: it sends the
+    ' window the X protocol's WM_DELETE_WINDOW message.
+    Public Shared Sub CloseWindow(ByVal window As String)
+        Dim display As IntPtr = XOpenDisplay(IntPtr.Zero)
+        Dim message As New XClientMessageEvent With {.type = 33, .window = New IntPtr(Long.Parse(window)), .format = 32,
+                                                     .message_type = XInternAtom(display, "WM_PROTOCOLS", False),
+                                                     .data0 = XInternAtom(display, "WM_DELETE_WINDOW", False)}
+        XSendEvent(display, message.window, False, IntPtr.Zero, message)
+        XCloseDisplay(display)
+    End Sub
+
     Public Sub Dispose() Implements IDisposable.Dispose
         Server.Stop()
         If LongTerm IsNot Nothing Then LongTerm.Stop()

@@ -15,6 +15,17 @@ Public Class StartTests
     End Sub
 
     <Fact>
+    Public Sub ClosingTheMainWindowSavesTheLayoutAndEndsTheProgram()
+        Dim data As String = Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString())
+        Using server As New StandIn(), program As Process = StandIn.Program(server.Server.Link("oper1", "oper1", Now), data)
+            StandIn.CloseWindow(StandIn.Window("^Ticket Search  --"))
+            Assert.True(program.WaitForExit(30000))
+            Assert.Equal(0, program.ExitCode)
+        End Using
+        Assert.True(File.Exists(data & "\LANLETRA\TicketSearchColumns.ini"))
+    End Sub
+
+    <Fact>
     Public Sub RequestEnvelopeDecodesBackWithTheCipher()
         Dim listener As New HttpListener()
         Dim port As Integer = StandIn.FreePort()

@@ -69,17 +69,27 @@ Public Class ToolsTests
     End Sub
 
     <Fact>
-    Public Sub CrashReportIsSentToTheApplicationServer()
+    Public Sub CrashReportIsSentToTheServerOfTheSettingsFile()
         Using server As New StandIn()
-            Using report As New TicketSearch.frmError()
-                report.message = "Timestamp: now" & vbCrLf & "System.Exception: provoked & reported"
-                report.WebHostAndPort = "127.0.0.1:" & server.Port
-                report.Show()
-                Dim messages As List(Of String) = StandIn.Drive(Sub() StandIn.Find(Of Button)(report, "btnSendReport").PerformClick(), New Dictionary(Of Type, Action(Of Form)))
-                Assert.Equal({"Error report has been sent, thank you!"}, messages)
+            ' Server A's port is no number: the program crashes while it reads its settings.
+            Dim ini As String = Path.ChangeExtension(New Uri(GetType(TicketSearch.Form1).Assembly.CodeBase).LocalPath, ".ini")
+            File.WriteAllText(ini, String.Format("web_host=http://127.0.0.1/ticketsearch{0}web_port={1}{0}web_porta=A{0}", vbCrLf, server.Port))
+            Dim received As DataTable
+            Using program As Process = StandIn.Program(Nothing, Path.GetTempPath())
+                Try
+                    StandIn.Key(StandIn.Window("^TicketSearch$"), "space")
+                    For attempt As Integer = 1 To 100
+                        received = server.Connect().GetSqlDs("SELECT [message] FROM [error_reports]").Tables(0)
+                        If received.Rows.Count > 0 Then Exit For
+                        Threading.Thread.Sleep(200)
+                    Next
+                Finally
+                    program.Kill()
+                    File.Delete(ini)
+                End Try
             End Using
-            Dim received As DataTable = server.Connect().GetSqlDs("SELECT [message] FROM [error_reports]").Tables(0)
-            Assert.Equal("Timestamp: now" & vbLf & "System.Exception: provoked & reported", CStr(received.Rows(0)(0)))
+            Assert.Contains("Server: 127.0.0.1:" & server.Port & vbLf, CStr(received.Rows(0)(0)))
+            Assert.Contains("InvalidCastException", CStr(received.Rows(0)(0)))
         End Using
     End Sub
 

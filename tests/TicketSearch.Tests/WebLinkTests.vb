@@ -1,28 +1,31 @@
 ' Starting from the center's web login link, and the CMS delivery export.
 Public Class WebLinkTests
 
-    ' Whether the program, started with the link, logs its start with the stand-in in time.
-    Private Shared Function StartsFrom(ByVal server As StandIn, ByVal link As String, ByVal seconds As Integer) As Boolean
-        Dim exe As String = New Uri(GetType(TicketSearch.Form1).Assembly.CodeBase).LocalPath
-        Using program As Process = Process.Start(New ProcessStartInfo("mono", """" & exe & """ """ & link & """") With {.UseShellExecute = False})
-            Try
-                For attempt As Integer = 1 To seconds * 5
-                    If server.Connect().GetSqlDs("SELECT [account] FROM [program_log] WHERE [account] = 'oper1'").Tables(0).Rows.Count > 0 Then Return True
-                    Threading.Thread.Sleep(200)
-                Next
-                Return False
-            Finally
-                program.Kill()
-            End Try
+    ' What the program's web login answers for the link: "OK" or its refusal (read from mono's
+    ' trace of LoginFromWeb's return), or Nothing where it returns none within a minute.
+    Private Shared Function LoginAnswer(ByVal link As String) As String
+        Dim answer As String = Nothing
+        Dim answered As New Threading.ManualResetEvent(False)
+        Using program As Process = StandIn.Program(link, Path.GetTempPath(), "--trace=M:TicketSearch.LanletraCommands:LoginFromWeb",
+                                                   Sub(sender As Object, e As DataReceivedEventArgs)
+                                                       Dim leave As Text.RegularExpressions.Match = Text.RegularExpressions.Regex.Match(If(e.Data, ""), "LEAVE: TicketSearch\.LanletraCommands:LoginFromWeb .*\[STRING:\w+:(.*)\]$")
+                                                       If leave.Success Then
+                                                           answer = leave.Groups(1).Value
+                                                           answered.Set()
+                                                       End If
+                                                   End Sub)
+            answered.WaitOne(60000)
+            program.Kill()
         End Using
+        Return answer
     End Function
 
     <Fact>
-    Public Sub FreshLinkLogsInAndStaleOneIsRefused()
+    Public Sub FreshLinkLogsInAndStaleOrWrongOneIsRefused()
         Using server As New StandIn()
-            Assert.Null(server.Server.Link("oper1", "wrong", Now))
-            Assert.False(StartsFrom(server, server.Server.Link("oper1", "oper1", Now.AddHours(-25)), 8))
-            Assert.True(StartsFrom(server, server.Server.Link("oper1", "oper1", Now), 60))
+            Assert.Equal("OK", LoginAnswer(server.Server.Link("oper1", "oper1", Now)))
+            Assert.Equal("ERR - Login credentials are more than 24 hours old, log in again!", LoginAnswer(server.Server.Link("oper1", "oper1", Now.AddHours(-25))))
+            Assert.Equal("ERR - Invalid account or password", LoginAnswer(server.Server.Link("oper1", "wrong", Now)))
         End Using
     End Sub
 
@@ -50,7 +53,8 @@ Public Class WebLinkTests
                 Environment.CurrentDirectory = previous
             End Try
         End Using
-        Dim files As String() = Directory.GetFiles(Path.Combine(folder, "TICKETS")).OrderBy(Function(f) f).ToArray()
+        ' Under Mono the program's "TICKETS\<date>_<n>.txt" is a file of that name in the folder.
+        Dim files As String() = Directory.GetFiles(folder, "TICKETS\*").OrderBy(Function(f) f).ToArray()
         Assert.Equal(2, files.Length)
         Dim first As String = File.ReadAllText(files(0))
         Assert.Contains("Subject: LORVEMEX RBW01 ", first)
