@@ -1615,7 +1615,7 @@ Public Class AppData
                     Dim szIndex As String
                     Dim bHaveIndex As Boolean = False
                     For Each szIndex In m_LTS_INDEXES
-                        If (String.Compare(szIndex, String.Format("{0}..{1}", szLTSDB, szComposite), True) = 0) Then bHaveIndex = True
+                        If (String.Compare(szIndex, String.Format("[{0}]..{1}", szLTSDB, szComposite), True) = 0) Then bHaveIndex = True
                     Next
                     If (bHaveIndex = False) Then Return False
                 Next

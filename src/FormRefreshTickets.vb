@@ -56,7 +56,8 @@ End Class
 #Region "FormRefreshTickets Thread"
 Public Class FormRefreshTicketsThread
     ''' <summary>
-    ''' These events are raised on the worker thread, so their handlers run on that thread.
+    ''' Started and Stopped are raised on the worker thread, StatusUpdate on the UI thread that
+    ''' fills the list; their handlers run on those threads.
     ''' </summary>
     Public Event StatusUpdate(ByVal nPosition As Integer, ByVal nTotal As Integer)
     Public Event Started()
@@ -81,7 +82,8 @@ Public Class FormRefreshTicketsThread
         RaiseEvent Started()
 
         Try
-            REFRESH_TICKETS()
+            ' The list belongs to the UI thread, so the filling is handed to it.
+            m_Form1.Invoke(New MethodInvoker(AddressOf REFRESH_TICKETS))
             RaiseEvent Stopped(True)
         Catch ex As Exception
             ' The error text is kept in m_szLastError.

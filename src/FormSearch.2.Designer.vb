@@ -1259,6 +1259,7 @@ Partial Class FormSearch
         'ListViewColumns
         '
         Me.ListViewColumns.CheckBoxes = True
+        Me.ListViewColumns.Columns.Add("Output Column", 650, System.Windows.Forms.HorizontalAlignment.Left)
         Me.ListViewColumns.FullRowSelect = True
         Me.ListViewColumns.GridLines = True
         Me.ListViewColumns.HideSelection = False

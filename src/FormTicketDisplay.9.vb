@@ -331,7 +331,7 @@ Partial Public Class FormTicketDisplay
             ' Ten rings from 100 to 1000 in steps of 100. k / 5280 turns feet into miles, so 500
             ' gives about 0.0947.
             For k = 100 To 1000 Step 100
-                MnewP = MbllseyeP.Buffer(k / 5280).ToMapPoints
+                MnewP = MbllseyeP.Buffer(k / 5280, True).ToMapPoints
                 ' The 500 and 1000 rings are drawn heavier in red as reference rings.
                 If k = 500 Or k = 1000 Then
                     MnewP.Pen = New System.Drawing.Pen(Color.Red, 2)

@@ -32,6 +32,25 @@ Public Class LongTermTests
     End Sub
 
     <Fact>
+    Public Sub LongTermServerSearchesByWorkDateWithItsIndex()
+        Using server As New StandIn(withLongTerm:=True)
+            Dim app As TicketSearch.AppData = server.Login()
+            Assert.True(app.SetDataSource_LongTermServer("admin", "admin"), app.m_szLastError)
+            Dim main As TicketSearch.Form1 = StandIn.MainWindow(app)
+            Dim completedFree As Boolean
+            Assert.Empty(SearchTests.Search(main, Sub(f)
+                                                      completedFree = StandIn.Find(Of CheckBox)(f, "CheckBox_Completed").Enabled
+                                                      StandIn.Find(Of CheckBox)(f, "CheckBox_Completed").Checked = False
+                                                      StandIn.Find(Of CheckBox)(f, "CheckBox_WorkDate").Checked = True
+                                                      StandIn.Find(Of DateTimePicker)(f, "DateTimePicker_WorkDate_FROM").Value = Today.AddYears(-1).AddDays(2)
+                                                      StandIn.Find(Of DateTimePicker)(f, "DateTimePicker_WorkDate_TO").Value = Today.AddYears(-1).AddDays(2).AddHours(23)
+                                                  End Sub))
+            Assert.True(completedFree)
+            Assert.Equal({"A000000101"}, StandIn.Find(Of ListView)(main, "ListViewTickets").Items.Cast(Of ListViewItem).Select(Function(i) i.Text).ToArray())
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub EmailQueuesTheSelectedTicketsForDelivery()
         Using server As New StandIn("USAS", withLongTerm:=True)
             Dim main As TicketSearch.Form1 = LastYearsTickets(server)

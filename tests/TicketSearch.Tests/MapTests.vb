@@ -76,6 +76,8 @@ Public Class MapTests
             Assert.Equal(10, bullseye.Parts.Part.Length)
             Dim outer As MapRect = bullseye.Parts.Part(9).Extent()
             Assert.Equal(2000 / 5280, outer.HeightInMiles(), 2)
+            ' A ring, not a square: its length is that of a circle of 1000 feet.
+            Assert.Equal(2 * Math.PI * 1000 / 5280, bullseye.Parts.Part(9).LengthInMiles(True), 2)
 
             StandIn.Find(Of Button)(display, "btnDistance").PerformClick()
             ClickMap(display, 100, 100)

@@ -76,6 +76,21 @@ Public Class SearchTests
     End Sub
 
     <Fact>
+    Public Sub ResultListIsFilledOnTheWindowsOwnThread()
+        Using server As New StandIn()
+            Dim main As TicketSearch.Form1 = StandIn.MainWindow(server.Login())
+            Dim fillers As New HashSet(Of Integer)
+            AddHandler StandIn.Find(Of ListView)(main, "ListViewTickets").ColumnWidthChanged, Sub() fillers.Add(Threading.Thread.CurrentThread.ManagedThreadId)
+            SearchTests.Search(main, Sub(f)
+                                         FromDaysAgo(f, 5)
+                                         StandIn.Find(Of ComboBox)(f, "ComboBox_TicketCategory").Text = "LREQ"
+                                     End Sub)
+            Assert.Equal("A000000101,A000000102,A000000103", Listed(main))
+            Assert.Equal({Threading.Thread.CurrentThread.ManagedThreadId}, fillers)
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub UserLimitedToItsMembersSeesOnlyTheirTickets()
         Using server As New StandIn()
             Dim main As TicketSearch.Form1 = ToolsTests.Listing(server, "mbruser", "mbruser")
@@ -101,6 +116,31 @@ Public Class SearchTests
             Assert.Contains("From Date is later than the To Date", refusals(1))
             Assert.Contains("No Output Columns specified", refusals(2))
             Assert.Contains("at least one search criteria", refusals(3))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub OutputColumnUntickedInTheListIsLeftOutOfTheSearch()
+        Using server As New StandIn()
+            Dim main As TicketSearch.Form1 = StandIn.MainWindow(server.Login())
+            Dim unticked As String = Nothing, wasTicked As Boolean
+            Search(main,
+                Sub(f)
+                    FromDaysAgo(f, 5)
+                    StandIn.Find(Of ComboBox)(f, "ComboBox_TicketCategory").Text = "LREQ"
+                    StandIn.Find(Of TabControl)(f, "TabControl1").SelectedTab = StandIn.Find(Of TabPage)(f, "TabPage_COLUMNS")
+                    ' The row that a click on the list's first line hits.
+                    Dim columns As ListView = StandIn.Find(Of ListView)(f, "ListViewColumns")
+                    Dim row As ListViewItem = columns.GetItemAt(40, columns.Items(0).Bounds.Top + 2)
+                    If row Is Nothing Then Return
+                    wasTicked = row.Checked
+                    row.Checked = False
+                    unticked = CType(row.Tag, TicketSearch.CTicketColumn).ColumnLabel()
+                End Sub)
+            Dim list As ListView = StandIn.Find(Of ListView)(main, "ListViewTickets")
+            Assert.True(wasTicked)
+            Assert.NotEmpty(list.Items)
+            Assert.DoesNotContain(unticked, list.Columns.Cast(Of ColumnHeader).Select(Function(c) c.Text))
         End Using
     End Sub
 
