@@ -24,8 +24,9 @@ Public Class Map
         Return bytes
     End Function
 
-    ' verb;state;county;layer;fields;... (see each verb below); the last argument True or -1
-    ' puts the record's id in front of its attributes.
+    ' verb;state;county;layer;fields;... (see each verb below); the flag after the filter, True or
+    ' -1, puts the record's id in front of its attributes. The pattern verbs add a second flag,
+    ' which gives each record once (the street names of several segments, grids by name).
     Public Function Bulk(ByVal argument As String) As String
         Dim a() As String = argument.Split(";"c)
         Dim verb As String = a(0).ToLower()
@@ -37,19 +38,22 @@ Public Class Map
         Dim condition As String = a(5)
         Dim pattern As String = Nothing
         Dim box() As Double = Nothing
+        Dim idFlag As String = a(a.Length - 1), distinct As Boolean = False
         Select Case verb
             Case "getshapes", "getattribs"                  ' filter;top;bottom;left;right;flag
                 box = Bounds(New Double() {Number(a(8)), Number(a(6)), Number(a(9)), Number(a(7))})
             Case "intersectshapes"                          ' filter;polygon;0;flag
                 box = Bounds(a(6).Split(","c, ":"c).Select(Function(v) Number(v)).ToArray())
-            Case "instrshapes", "instrattribs"              ' attribute;pattern with *;flag;flag
+            Case "instrshapes", "instrattribs"              ' attribute;pattern with *;flag;once flag
                 condition = a(5) & " LIKE @p0"
                 pattern = a(6).Replace("*", "%")
+                idFlag = a(7)
+                distinct = (a(8) = "True" OrElse a(8) = "-1")
         End Select
         For Each name As String In fields.Concat(New String() {If(pattern Is Nothing, "id", a(5))})
             If Not Regex.IsMatch(name, "^\w+$") Then Return "ERR - Invalid field: " & name
         Next
-        Dim withId As Boolean = (a(a.Length - 1) = "True" OrElse a(a.Length - 1) = "-1")
+        Dim withId As Boolean = (idFlag = "True" OrElse idFlag = "-1")
 
         Dim parts As Match = Regex.Match(condition, "^(.*?)(\s+order\s+by\s+.*)?$", RegexOptions.IgnoreCase Or RegexOptions.Singleline)
         Dim sql As String = String.Format("SELECT id, shape{0} FROM {1}{2}{3}",
@@ -63,7 +67,8 @@ Public Class Map
             For Each f As String In fields
                 label.Add(Convert.ToString(row(f), CultureInfo.InvariantCulture))
             Next
-            records.Add(String.Join(":", label.ToArray()) & If(verb.EndsWith("attribs"), "", "," & CStr(row("shape"))))
+            Dim record As String = String.Join(":", label.ToArray()) & If(verb.EndsWith("attribs"), "", "," & CStr(row("shape")))
+            If Not (distinct AndAlso records.Contains(record)) Then records.Add(record)
         Next
         Return "OK;" & String.Join(";", records.ToArray())
     End Function

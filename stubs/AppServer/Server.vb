@@ -142,7 +142,16 @@ Public Class Server
         Reply(context, Encoding.ASCII.GetBytes(text))
     End Sub
 
+    ' Compressed with deflate where the request accepts it, as the real server answers.
     Private Shared Sub Reply(ByVal context As HttpListenerContext, ByVal bytes() As Byte)
+        If ("" & context.Request.Headers("Accept-Encoding")).ToLower().Contains("deflate") Then
+            Dim packed As New MemoryStream()
+            Using deflate As New Compression.DeflateStream(packed, Compression.CompressionMode.Compress)
+                deflate.Write(bytes, 0, bytes.Length)
+            End Using
+            bytes = packed.ToArray()
+            context.Response.AddHeader("Content-Encoding", "deflate")
+        End If
         context.Response.ContentLength64 = bytes.Length
         context.Response.OutputStream.Write(bytes, 0, bytes.Length)
         context.Response.Close()

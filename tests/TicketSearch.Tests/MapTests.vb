@@ -67,6 +67,32 @@ Public Class MapTests
         End Using
     End Sub
 
+    ' Picks the map tool's tab, fills its text box and presses its button; gives the messages shown.
+    Private Shared Function UseTool(ByVal display As TicketSearch.FormTicketDisplay, ByVal tab As String, ByVal box As String, ByVal text As String, ByVal button As String) As List(Of String)
+        Dim tools As TabControl = StandIn.Find(Of TabControl)(display, "TabControl1")
+        tools.SelectedTab = tools.TabPages.Cast(Of TabPage).Single(Function(t) t.Text = tab)
+        StandIn.Find(Of TextBox)(display, box).Text = text
+        Return StandIn.Drive(Sub() StandIn.Find(Of Button)(display, button).PerformClick(), New Dictionary(Of Type, Action(Of Form)))
+    End Function
+
+    <Fact>
+    Public Sub PatternSearchesFindStreetsParcelOwnersAndMileposts()
+        Using server As New StandIn(), display As TicketSearch.FormTicketDisplay = OpenMap(server)
+            Assert.Empty(UseTool(display, "1-Street Search", "Search", "ridge", "btnSearch"))
+            Dim streets As ListBox = StandIn.Find(Of ListBox)(display, "Searches")
+            Assert.Equal({"MAPLE RIDGE RD"}, streets.Items.Cast(Of String).ToArray())
+            streets.SelectedIndex = 0
+            Assert.Empty(StandIn.Drive(Sub() StandIn.Click(display, "Searches_Click"), New Dictionary(Of Type, Action(Of Form))))
+            Assert.Equal(2, StandIn.Find(Of ListBox)(display, "Streets2").Items.Count)
+
+            Assert.Empty(UseTool(display, "8-Parcel", "txtParcelSearch", "sample", "btnOwner"))
+            Assert.Equal({" P-1001", "SAMPLE PAT", "RES"}, {"txtParcelName", "txtParcelOwner", "txtParcelClass"}.Select(Function(n) StandIn.Find(Of TextBox)(display, n).Text).ToArray())
+
+            Assert.Empty(UseTool(display, "6-RR Mk", "txtRRSearch", "mp 12", "btnRRSearch"))
+            Assert.Equal({"1) MP 12.0", "2) MP 12.5"}, StandIn.Find(Of ListBox)(display, "RRMarkerList").Items.Cast(Of String).ToArray())
+        End Using
+    End Sub
+
     <Fact>
     Public Sub BullseyeRingsAndDistanceAreMeasuredInFeetAndMiles()
         Using server As New StandIn(), display As TicketSearch.FormTicketDisplay = OpenMap(server)
