@@ -1896,11 +1896,11 @@ Public Class AppData
                             m_bPhoneOrCompany = HelperFunc.StringIsTrue(szSplit(1))
                         Case "ticketsearch_lts_email_cache"
                             m_szLTSEmailCacheFilename = szSplit(1)
+                        Case "vgin_url"
+                            m_szVginUrl = szSplit(1)
                         ' Only the part before the first comma is kept, so "A,B" keeps "A". A
                         ' leading comma sits at index 0, fails the > 0 test, and the whole
                         ' value is kept.
-                        Case "vgin_url"
-                            m_szVginUrl = szSplit(1)
                         Case "deliveries"
                             m_szDeliveries = szSplit(1)
                             If (m_szDeliveries.IndexOf(",") > 0) Then

@@ -199,7 +199,6 @@ Public Class FormRefreshTicketsThread
         oLvwCol.Order = SortOrder.Ascending
         ' The sort compares the displayed text, so dates, Yes/No and "<null>" sort as strings.
         oLvwCol.CompareMethod = ListViewColumnSorter.ListViewColumnSorterCompareType.CaseInsensitiveStringCompare
-        lvwTickets.ListViewItemSorter = oLvwCol
         lvwTickets.Sort()
 
         'now durn it, bind ...

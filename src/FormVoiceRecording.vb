@@ -8,6 +8,7 @@ Public Class FormVoiceRecording
 
     Private Delegate Sub OnFinishedDelegate(ByVal bSuccess As Boolean, ByVal szErrorMessage As String)
     Private Delegate Sub OnStatusUpdateDelegate(ByVal szStatus As String)
+    Private Delegate Sub OnProgressDelegate(ByVal nPercent As Integer)
 
     Public m_szTicket As String = String.Empty
     Public m_szClientName As String = String.Empty
@@ -81,6 +82,15 @@ Public Class FormVoiceRecording
         Label_Status.Text = szStatus
     End Sub
 
+    Private Sub OnProgress(ByVal nPercent As Integer)
+        If Me.InvokeRequired Then
+            BeginInvoke(New OnProgressDelegate(AddressOf OnProgress), nPercent)
+            Return
+        End If
+
+        ProgressBar1.Value = nPercent
+    End Sub
+
     Private Sub _BACKGROUND_GetVoiceRecording()
         Dim bSuccess As Boolean = False
         Dim szError As String = String.Empty
@@ -140,8 +150,7 @@ Public Class FormVoiceRecording
                             Dim nPercent As Integer = CInt(100.0 * (CDbl(nOffset) / CDbl(nLength)))
                             If nPercent < 0 Then nPercent = 0
                             If nPercent > 100 Then nPercent = 100
-                            ' The bar belongs to the UI thread, so the value is handed to it.
-                            Me.BeginInvoke(New Action(Of Integer)(Sub(p) ProgressBar1.Value = p), nPercent)
+                            OnProgress(nPercent)
                         End If
                     Loop While nLength < 0 OrElse nOffset < nLength
 

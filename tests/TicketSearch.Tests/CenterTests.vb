@@ -11,21 +11,16 @@ Public Class CenterTests
     End Function
 
     <Theory>
-    <InlineData("USAS", "Limit 10,000", " USAS ")>
-    <InlineData("JULIE", "CheckBoxPreMarked", "JULIEa")>
-    Public Sub SearchDialogAndTicketWindowFollowTheCenter(ByVal center As String, ByVal centerOnly As String, ByVal header As String)
+    <InlineData("USAS", "Limit 10,000")>
+    <InlineData("JULIE", "CheckBoxPreMarked")>
+    Public Sub SearchDialogFollowsTheCenter(ByVal center As String, ByVal centerOnly As String)
         Using server As New StandIn(center)
-            Dim main As TicketSearch.Form1 = StandIn.MainWindow(server.Login())
-            Using search As TicketSearch.FormSearch = OpenSearch(main)
+            Using search As TicketSearch.FormSearch = OpenSearch(StandIn.MainWindow(server.Login()))
                 If center = "USAS" Then
                     Assert.Contains(centerOnly, StandIn.Find(Of ComboBox)(search, "ComboBoxMaxRows").Items.Cast(Of Object).Select(Function(o) o.ToString()))
                 Else
                     Assert.True(StandIn.Find(Of CheckBox)(search, centerOnly).Visible)
                 End If
-            End Using
-            Using display As TicketSearch.FormTicketDisplay = StandIn.OpenTicket(main, "A000000101", "00")
-                Assert.Equal("Details:  Ticket A000000101-00", display.Text)
-                Assert.Contains(header, StandIn.Find(Of TextBox)(display, "txtTicket").Text)
             End Using
         End Using
     End Sub

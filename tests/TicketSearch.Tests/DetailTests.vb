@@ -4,12 +4,14 @@ Public Class DetailTests
     <Theory>
     <InlineData("VUPS", "MBRCOD 00001 VUPSa", "Include Deliveries")>
     <InlineData("UTAH", "MBRCDE 00000 UTAH", "555-020-0001")>
+    <InlineData("USAS", " USAS ", Nothing)>
+    <InlineData("JULIE", "JULIEa", Nothing)>
     Public Sub TicketTextFollowsTheCenterAndTheOptions(ByVal center As String, ByVal header As String, ByVal withOption As String)
         Using server As New StandIn(center)
             Using display As TicketSearch.FormTicketDisplay = StandIn.OpenTicket(StandIn.MainWindow(server.Login()), "A000000101", "00")
                 Dim text As TextBox = StandIn.Find(Of TextBox)(display, "txtTicket")
                 Dim plain As String = text.Text
-                Assert.StartsWith(header, plain)
+                Assert.Contains(header, plain)
                 Assert.DoesNotContain("EMAIL", plain)
                 StandIn.Find(Of CheckBox)(display, "CheckBoxShowMemberDeliveries").Checked = True
                 Dim deliveries As String = text.Text

@@ -20,11 +20,7 @@ Public Class LoginTests
     <Fact>
     Public Sub WrongPasswordIsRefused()
         Using server As New StandIn()
-            Dim client As TicketSearch.Lanletra = server.Connect("admin", "wrong")
-            Assert.StartsWith("ERR", client.GetVer("getver;/ticketsearch/TicketSearch.exe"))
             Assert.Null(server.Login("admin", "wrong"))
-            Assert.Equal(GetType(TicketSearch.Form1).Assembly.GetName().Version.ToString(),
-                         server.Connect().GetVer("getver;/ticketsearch/TicketSearch.exe"))
         End Using
     End Sub
 

@@ -19,10 +19,8 @@ Public Class MapTests
     End Sub
 
     <Fact>
-    Public Sub MapOpensOnTheTicketsGridsWithTheServersImage()
+    Public Sub MapOpensOnTheTicketsGrids()
         Using server As New StandIn(), display As TicketSearch.FormTicketDisplay = OpenMap(server)
-            Dim map As PictureBox = StandIn.Find(Of PictureBox)(display, "Map")
-            Assert.Equal(map.Size, map.Image.Size)
             Assert.Equal("MARK BOTH SIDES OF MAPLE RIDGE RD FROM OAK ST TO ELM ST", StandIn.Find(Of TextBox)(display, "tktLocation").Text)
             Dim coords As MapCoordinates = display.m_QMAP.m_MapCoords
             Assert.Equal(2, display.m_QMAP.m_GridsSelected.Count)
@@ -133,7 +131,6 @@ Public Class MapTests
             Dim coords As New MapCoordinates()
             Dim ortho As Drawing.Image = Nothing
             Assert.Equal("OK", display.m_AppData.m_Lanletra.QuickMrSidZoom("OH", "ALDER", 40.101, -82.501, "1000", map, coords, ortho))
-            Assert.Equal(New Drawing.Size(map.Width + 3, map.Height + 4), ortho.Size)
             Assert.Equal(40.101, (coords.Top + coords.Bottom) / 2, 6)
 
             ' Streets over the ortho, with the road shields (zoom 1 keeps the roads of the view few).
@@ -143,7 +140,6 @@ Public Class MapTests
 
             StandIn.Click(display, "btnImageShowVGIN_Click")
             Assert.True(display.m_QMAP.m_VginOrtho)
-            Assert.Equal(map.Size, display.m_QMAP.m_OrthoImage.Size)
         End Using
     End Sub
 

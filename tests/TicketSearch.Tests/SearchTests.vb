@@ -148,8 +148,23 @@ Public Class SearchTests
     Public Sub CountShowsTheNumberAndReopensTheSearch()
         Using server As New StandIn()
             Dim main As TicketSearch.Form1 = StandIn.MainWindow(server.Login())
-            Dim messages As List(Of String) = Search(main, Sub(f) StandIn.Find(Of ComboBox)(f, "ComboBox_TicketType").Text = "", "btnCount")
-            Assert.Equal({"There are 1 matching Ticket"}, messages)
+            ' The first dialog counts; the one that opens after the count is cancelled.
+            Dim shown As Integer = 0, counted As Date
+            Dim handlers As New Dictionary(Of Type, Action(Of Form))
+            handlers(GetType(TicketSearch.FormSearch)) =
+                Sub(f As Form)
+                    If shown = 0 Then
+                        shown = 1
+                        StandIn.Find(Of ComboBox)(f, "ComboBox_TicketType").Text = ""
+                        StandIn.Find(Of Button)(f, "btnCount").PerformClick()
+                        counted = Now
+                    ElseIf (Now - counted).TotalSeconds > 1 Then
+                        shown = 2
+                        f.DialogResult = DialogResult.Cancel
+                    End If
+                End Sub
+            Assert.Equal({"There are 1 matching Ticket"}, StandIn.Drive(Sub() StandIn.Click(main, "btnNewSearch_Click"), handlers))
+            Assert.Equal(2, shown)
             Assert.Equal("", Listed(main))
         End Using
     End Sub

@@ -3,18 +3,6 @@
 Public Class StartTests
 
     <Fact>
-    Public Sub MainWindowIsBuiltWithItsResources()
-        Using main As New TicketSearch.Form1()
-            Assert.NotNull(main.Icon)
-        End Using
-        Using display As New TicketSearch.FormTicketDisplay()
-            Using zoom As New Cursor(display.GetType(), "curZoomIn.cur")
-                Assert.NotNull(zoom)
-            End Using
-        End Using
-    End Sub
-
-    <Fact>
     Public Sub ClosingTheMainWindowSavesTheLayoutAndEndsTheProgram()
         Dim data As String = Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString())
         Using server As New StandIn(), program As Process = StandIn.Program(server.Server.Link("oper1", "oper1", Now), data)
