@@ -26,7 +26,7 @@ Public Class Map
 
     ' verb;state;county;layer;fields;... (see each verb below); the flag after the filter, True or
     ' -1, puts the record's id in front of its attributes. The pattern verbs add a second flag,
-    ' which gives each record once (the street names of several segments, grids by name).
+    ' which gives each record once (a street's name once for its several segments).
     Public Function Bulk(ByVal argument As String) As String
         Dim a() As String = argument.Split(";"c)
         Dim verb As String = a(0).ToLower()
