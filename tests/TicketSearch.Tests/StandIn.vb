@@ -148,9 +148,9 @@ Public Class StandIn
         Return started
     End Function
 
-    ' The X window of another process whose title matches the pattern, once it is there (xdotool).
+    ' The X window of another process whose title matches the pattern, once it is shown (xdotool).
     Public Shared Function Window(ByVal titlePattern As String) As String
-        Using search As Process = Process.Start(New ProcessStartInfo("timeout", "60 xdotool search --sync --name """ & titlePattern & """") With {.UseShellExecute = False, .RedirectStandardOutput = True})
+        Using search As Process = Process.Start(New ProcessStartInfo("timeout", "60 xdotool search --sync --onlyvisible --name """ & titlePattern & """") With {.UseShellExecute = False, .RedirectStandardOutput = True})
             Return search.StandardOutput.ReadLine()
         End Using
     End Function

@@ -7,7 +7,9 @@ Public Class StartTests
         Dim data As String = Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString())
         Using server As New StandIn(), program As Process = StandIn.Program(server.Server.Link("oper1", "oper1", Now), data)
             StandIn.CloseWindow(StandIn.Window("^Ticket Search  --"))
-            Assert.True(program.WaitForExit(30000))
+            Dim ended As Boolean = program.WaitForExit(30000)
+            If Not ended Then program.Kill()
+            Assert.True(ended)
             Assert.Equal(0, program.ExitCode)
         End Using
         Assert.True(File.Exists(data & "\LANLETRA\TicketSearchColumns.ini"))
