@@ -4,16 +4,18 @@ Public Class LongTermTests
 
     Private Shared ReadOnly LastYear As Integer = Now.Year - 1
 
-    ' A main window switched to long-term storage, listing last year's LREQ tickets.
-    Private Shared Function LastYearsTickets(ByVal server As StandIn) As TicketSearch.Form1
+    ' A main window switched to long-term storage, listing what fill searches for, by default last
+    ' year's LREQ tickets.
+    Private Shared Function LastYearsTickets(ByVal server As StandIn, Optional ByVal fill As Action(Of TicketSearch.FormSearch) = Nothing) As TicketSearch.Form1
         Dim app As TicketSearch.AppData = server.Login()
         Assert.True(app.SetDataSource_LongTermServer("admin", "admin"), app.m_szLastError)
         Dim main As TicketSearch.Form1 = StandIn.MainWindow(app)
-        Assert.Empty(SearchTests.Search(main, Sub(f)
-                                                  StandIn.Find(Of DateTimePicker)(f, "DateTimePicker_Completed_FROM").Value = Today.AddYears(-1).AddDays(-5)
-                                                  StandIn.Find(Of DateTimePicker)(f, "DateTimePicker_Completed_TO").Value = Today.AddYears(-1).AddHours(23)
-                                                  StandIn.Find(Of ComboBox)(f, "ComboBox_TicketCategory").Text = "LREQ"
-                                              End Sub))
+        If fill Is Nothing Then fill = Sub(f)
+                                           StandIn.Find(Of DateTimePicker)(f, "DateTimePicker_Completed_FROM").Value = Today.AddYears(-1).AddDays(-5)
+                                           StandIn.Find(Of DateTimePicker)(f, "DateTimePicker_Completed_TO").Value = Today.AddYears(-1).AddHours(23)
+                                           StandIn.Find(Of ComboBox)(f, "ComboBox_TicketCategory").Text = "LREQ"
+                                       End Sub
+        Assert.Empty(SearchTests.Search(main, fill))
         Return main
     End Function
 
@@ -34,17 +36,14 @@ Public Class LongTermTests
     <Fact>
     Public Sub LongTermServerSearchesByWorkDateWithItsIndex()
         Using server As New StandIn(withLongTerm:=True)
-            Dim app As TicketSearch.AppData = server.Login()
-            Assert.True(app.SetDataSource_LongTermServer("admin", "admin"), app.m_szLastError)
-            Dim main As TicketSearch.Form1 = StandIn.MainWindow(app)
             Dim completedFree As Boolean
-            Assert.Empty(SearchTests.Search(main, Sub(f)
-                                                      completedFree = StandIn.Find(Of CheckBox)(f, "CheckBox_Completed").Enabled
-                                                      StandIn.Find(Of CheckBox)(f, "CheckBox_Completed").Checked = False
-                                                      StandIn.Find(Of CheckBox)(f, "CheckBox_WorkDate").Checked = True
-                                                      StandIn.Find(Of DateTimePicker)(f, "DateTimePicker_WorkDate_FROM").Value = Today.AddYears(-1).AddDays(2)
-                                                      StandIn.Find(Of DateTimePicker)(f, "DateTimePicker_WorkDate_TO").Value = Today.AddYears(-1).AddDays(2).AddHours(23)
-                                                  End Sub))
+            Dim main As TicketSearch.Form1 = LastYearsTickets(server, Sub(f)
+                                                                          completedFree = StandIn.Find(Of CheckBox)(f, "CheckBox_Completed").Enabled
+                                                                          StandIn.Find(Of CheckBox)(f, "CheckBox_Completed").Checked = False
+                                                                          StandIn.Find(Of CheckBox)(f, "CheckBox_WorkDate").Checked = True
+                                                                          StandIn.Find(Of DateTimePicker)(f, "DateTimePicker_WorkDate_FROM").Value = Today.AddYears(-1).AddDays(2)
+                                                                          StandIn.Find(Of DateTimePicker)(f, "DateTimePicker_WorkDate_TO").Value = Today.AddYears(-1).AddDays(2).AddHours(23)
+                                                                      End Sub)
             Assert.True(completedFree)
             Assert.Equal({"A000000101"}, StandIn.Find(Of ListView)(main, "ListViewTickets").Items.Cast(Of ListViewItem).Select(Function(i) i.Text).ToArray())
         End Using
