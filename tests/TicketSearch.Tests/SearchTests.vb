@@ -32,6 +32,12 @@ Public Class SearchTests
         StandIn.Find(Of DateTimePicker)(search, "DateTimePicker_Completed_FROM").Value = Today.AddDays(-days)
     End Sub
 
+    ' The LREQ tickets of the last five days (A000000101, -102, -103 for an unlimited user).
+    Friend Shared Sub FiveDaysOfLREQ(ByVal search As TicketSearch.FormSearch)
+        FromDaysAgo(search, 5)
+        StandIn.Find(Of ComboBox)(search, "ComboBox_TicketCategory").Text = "LREQ"
+    End Sub
+
     <Theory>
     <InlineData("completed", "A000000103")>
     <InlineData("ticket", "A000000101")>
@@ -81,10 +87,7 @@ Public Class SearchTests
             Dim main As TicketSearch.Form1 = StandIn.MainWindow(server.Login())
             Dim fillers As New HashSet(Of Integer)
             AddHandler StandIn.Find(Of ListView)(main, "ListViewTickets").ColumnWidthChanged, Sub() fillers.Add(Threading.Thread.CurrentThread.ManagedThreadId)
-            SearchTests.Search(main, Sub(f)
-                                         FromDaysAgo(f, 5)
-                                         StandIn.Find(Of ComboBox)(f, "ComboBox_TicketCategory").Text = "LREQ"
-                                     End Sub)
+            Search(main, AddressOf FiveDaysOfLREQ)
             Assert.Equal("A000000101,A000000102,A000000103", Listed(main))
             Assert.Equal({Threading.Thread.CurrentThread.ManagedThreadId}, fillers)
         End Using
@@ -126,8 +129,7 @@ Public Class SearchTests
             Dim unticked As String = Nothing, wasTicked As Boolean
             Search(main,
                 Sub(f)
-                    FromDaysAgo(f, 5)
-                    StandIn.Find(Of ComboBox)(f, "ComboBox_TicketCategory").Text = "LREQ"
+                    FiveDaysOfLREQ(f)
                     StandIn.Find(Of TabControl)(f, "TabControl1").SelectedTab = StandIn.Find(Of TabPage)(f, "TabPage_COLUMNS")
                     ' The row that a click on the list's first line hits.
                     Dim columns As ListView = StandIn.Find(Of ListView)(f, "ListViewColumns")

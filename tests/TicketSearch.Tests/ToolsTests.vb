@@ -1,14 +1,10 @@
 ' Copy to clipboard, the diagnostics dialog and the crash report.
 Public Class ToolsTests
 
-    ' A main window listing the LREQ tickets of the last five days that the user may see
-    ' (A000000101, -102, -103 for an unlimited user).
+    ' A main window listing the LREQ tickets of the last five days that the user may see.
     Friend Shared Function Listing(ByVal server As StandIn, Optional ByVal account As String = "admin", Optional ByVal password As String = "admin") As TicketSearch.Form1
         Dim main As TicketSearch.Form1 = StandIn.MainWindow(server.Login(account, password))
-        SearchTests.Search(main, Sub(f)
-                                     SearchTests.FromDaysAgo(f, 5)
-                                     StandIn.Find(Of ComboBox)(f, "ComboBox_TicketCategory").Text = "LREQ"
-                                 End Sub)
+        SearchTests.Search(main, AddressOf SearchTests.FiveDaysOfLREQ)
         Return main
     End Function
 
