@@ -148,11 +148,16 @@ Public Class StandIn
         Return started
     End Function
 
-    ' The X window of another process whose title matches the pattern, once it is shown (xdotool).
+    ' The X window of another process whose title matches the pattern, once it is shown (xdotool,
+    ' which ends with no answer where a window goes away while it looks; it then looks again).
     Public Shared Function Window(ByVal titlePattern As String) As String
-        Using search As Process = Process.Start(New ProcessStartInfo("timeout", "60 xdotool search --sync --onlyvisible --name """ & titlePattern & """") With {.UseShellExecute = False, .RedirectStandardOutput = True})
-            Return search.StandardOutput.ReadLine()
-        End Using
+        For attempt As Integer = 1 To 12
+            Using search As Process = Process.Start(New ProcessStartInfo("timeout", "5 xdotool search --sync --onlyvisible --name """ & titlePattern & """") With {.UseShellExecute = False, .RedirectStandardOutput = True})
+                Dim found As String = search.StandardOutput.ReadLine()
+                If found IsNot Nothing Then Return found
+            End Using
+        Next
+        Return Nothing
     End Function
 
     ' Presses a key (xdotool's name for it) in a window of another process.
