@@ -117,7 +117,7 @@ Public Class Abbr
                     If dir_str > 0 Then
                         ' The word is already a standard abbreviation, such as "ST" or "N".
                         ste_str(typ_cnt) = typ_str(typ_cnt)
-                        x_cnt = InStrRev(",", Left$(abbr_table, dir_str), -1) + 1
+                        x_cnt = InStrRev(Left$(abbr_table, dir_str), ",", -1) + 1
                         sfx_str(typ_cnt) = Mid(abbr_table, x_cnt, (dir_str - x_cnt))
                     Else
                         ignore1 = ""
