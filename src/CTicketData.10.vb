@@ -236,9 +236,9 @@ Partial Public Class CTicketData
             oMapExt = oMapPoly.Extent(Nothing)
 
             Dim bboxtop As String = Format(oMapExt.Bottom, "##.#####0")
-            Dim bboxbot As Double = Format(oMapExt.Top, "##.#####0")
-            Dim bboxleft As Double = Format(oMapExt.Left, "###.#####0")
-            Dim bboxright As Double = Format(oMapExt.Right, "###.#####0")
+            Dim bboxbot As String = Format(oMapExt.Top, "##.#####0")
+            Dim bboxleft As String = Format(oMapExt.Left, "###.#####0")
+            Dim bboxright As String = Format(oMapExt.Right, "###.#####0")
 
             ' The two lines pair Top with Left and Top with Right, then Bottom with Right and
             ' Bottom with Left. The four extent corners therefore run in ring order.
