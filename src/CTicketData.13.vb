@@ -556,7 +556,7 @@ Partial Public Class CTicketData
                         ' column lines up.
                         sText.Append(CInt(drCurr.Item("polygon")).ToString.PadRight(9))
                         sText.Append(" ")
-                        sText.Append(IIf(CBool(drCurr.Item("show")), "Y", "N"))
+                        sText.Append(IIf(Not bHaveShowColumn OrElse CBool(drCurr.Item("show")), "Y", "N"))
                         sText.Append("    ")
                         sText.Append(IIf(CBool(drCurr.Item("add_operator")) = True, "Y", "N"))
                         sText.Append(vbCrLf)
