@@ -471,6 +471,7 @@ Partial Public Class CTicketData
                     sWB.Append(CType(Row("new_ticket"), String))
                     sWB.Append(vbCrLf)
                 Next
+                sWB.Append(vbCrLf)
             End If
             '-------------------
             'Verified                   Ticket     Rev Type Account
