@@ -67,6 +67,7 @@ Partial Public Class CTicketData
             st_From = CType(tkRow.Item("st_from_address"), String).Trim
         End If
         If Not IsDBNull(tkRow.Item("st_to_address")) Then
+            st_to = CType(tkRow.Item("st_to_address"), String).Trim
             If st_From.Length > 0 Then
                 If st_From <> st_to Then
                     If st_to <> "" Then
