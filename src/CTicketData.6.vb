@@ -438,8 +438,8 @@ Partial Public Class CTicketData
         If sTemp.Length < 25 Then
           sValue = theAppData.GET_MEMBER_GROUP_CODE(sItem)
           ' With no group code, the first three characters of the member code are used. A code
-          ' shorter than three characters makes Substring throw.
-          If sValue.Length = 0 Then sValue = sItem.Substring(0, 3)
+          ' shorter than three characters is used whole.
+          If sValue.Length = 0 Then sValue = sItem.Substring(0, Math.Min(3, sItem.Length))
           sTemp = String.Format("{0} ({1})", sTemp, sValue)
         End If
         ' Only the left column is padded to 39, so the right entry starts at 48 (7 + 2 + 39).
