@@ -330,8 +330,8 @@ Partial Public Class CTicketData
                     strGroupName = theAppData.GET_MEMBER_GROUP_CODE(strMemberCode)
                     If (strGroupName.Length = 0) Then
                         ' If the member has no group code, the first 3 characters of the member
-                        ' code are used instead. A code shorter than 3 characters throws here.
-                        strGroupName = strMemberCode.Substring(0, 3)
+                        ' code are used instead. A code shorter than 3 characters is used whole.
+                        strGroupName = strMemberCode.Substring(0, Math.Min(3, strMemberCode.Length))
                     End If
                     strTmp = String.Format("{0} ({1})", strTmp, strGroupName)
                 End If
