@@ -100,7 +100,7 @@ Partial Public Class CTicketData
         sb.AppendFormat("Expires         Date: {0}   Time: {1}", dtExpireDate.ToString("MM/dd/yy"), dtExpireDate.ToString("hh:mm tt"))
         sb.Append(vbCrLf)
         ' A null original ticket formats as an empty string, leaving just the label.
-        sb.AppendFormat("Old Tkt No: {0}", dr("original_ticket"))
+        sb.AppendFormat("Old Tkt No: {0}", strOriginalTicket)
         sb.Append(vbCrLf)
         sb.AppendFormat("Original Call   Date: {0}   Time: {1}   Op: {2}", dtOriginal.ToString("MM/dd/yy"), dtOriginal.ToString("hh:mm tt"), dr("original_account"))
         sb.Append(vbCrLf)
