@@ -378,9 +378,9 @@ Partial Public Class CTicketData
             Dim mybox As PolyMap.MapRect = mline.Extent(Nothing)
 
             Dim myMaxy As String = Format(mybox.Bottom, "##.#####0")
-            Dim myMiny As Double = Format(mybox.Top, "##.#####0")
-            Dim myMinx As Double = Format(mybox.Left, "###.#####0")
-            Dim myMaxx As Double = Format(mybox.Right, "###.#####0")
+            Dim myMiny As String = Format(mybox.Top, "##.#####0")
+            Dim myMinx As String = Format(mybox.Left, "###.#####0")
+            Dim myMaxx As String = Format(mybox.Right, "###.#####0")
 
             ' Polygon : 35.072665/-98.738854 35.072665/-98.687635
             '         : 35.054482/-98.687635 35.054482/-98.738854
