@@ -291,9 +291,10 @@ Partial Public Class CTicketData
 		' Expects m_DT_Ticket_Members to be loaded; unlike the grid helpers there is no Nothing
 		' check here.
 		For Each row In m_DT_Ticket_Members.Rows
-			' IIf evaluates both branches, so row("show") is read and cast even when bFilterByShow
-			' is False; every member row needs a non-null "show" column either way.
-			bAdd = CType(IIf(bFilterByShow, CType(row("show"), Boolean), True), Boolean)
+			' row("show") is read and cast only when bFilterByShow is True; then every member row
+			' needs a non-null "show" column.
+			bAdd = True
+			If (bFilterByShow = True) Then bAdd = CType(row("show"), Boolean)
 			If (bAdd = True) Then
 				If (sb.Length > 0) Then sb.Append(" ")
 				sb.Append(row("code"))
