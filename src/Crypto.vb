@@ -22,7 +22,7 @@ Public Class Crypto
         Do While t.Length < sz
             ' append a random character from c to t:
             rng.GetBytes(buf)
-            t = t + c.Substring(CInt(BitConverter.ToUInt32(buf, 0) Mod CUInt(c.Length - 1)), 1)
+            t = t + c.Substring(CInt(BitConverter.ToUInt32(buf, 0) Mod CUInt(c.Length)), 1)
         Loop
         rng.Dispose()
 
