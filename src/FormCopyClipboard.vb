@@ -185,11 +185,11 @@ Public Class FormCopyClipboard
                 If S_ITEM.Trim.Length >= 4 Then
                     If (S_ITEM.EndsWith(" PM") = True) Then
                         If (IsDate(S_ITEM.Substring(0, S_ITEM.Length - 3)) = True) Then
-                            S_ITEM = S_ITEM.Substring(0, S_ITEM.Length - 3)
+                            S_ITEM = Format(CDate(S_ITEM), CStr(IIf(CDate(S_ITEM).Date = Date.MinValue, "HH:mm:ss", System.Globalization.DateTimeFormatInfo.CurrentInfo.ShortDatePattern & " HH:mm:ss")))
                         End If
                     End If
                 End If
-                s_Data.AppendFormat("""{0}""{1}", S_ITEM, vbTab)
+                s_Data.AppendFormat("""{0}""{1}", S_ITEM.Replace("""", """"""), vbTab)
             Next
             ' Rows end with a carriage return only, not CR+LF.
             s_Data.Append(vbCr)
