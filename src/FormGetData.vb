@@ -33,10 +33,18 @@ Public Class FormGetData
     ''' after closing.
     ''' </summary>
     Private Sub FormInitThread_OnStopped(ByVal bSuccess As Boolean) Handles m_GetDataThread.Stopped
+        If Me.InvokeRequired Then
+            Me.BeginInvoke(New Action(Of Boolean)(AddressOf FormInitThread_OnStopped), bSuccess)
+            Return
+        End If
         m_bSuccess = bSuccess
         Me.Close()
     End Sub
     Private Sub FormInitThread_OnStatusUpdate(ByVal szStatus As String) Handles m_GetDataThread.StatusUpdate
+        If Me.InvokeRequired Then
+            Me.BeginInvoke(New Action(Of String)(AddressOf FormInitThread_OnStatusUpdate), szStatus)
+            Return
+        End If
         labelStatus.Text = szStatus
     End Sub
 End Class
