@@ -46,7 +46,7 @@ Public Class FormGetDataThread
                 theDs = Nothing
             Else
 
-                Dim szError As String
+                Dim szError As String = Nothing
 
                 Select Case (m_PARAM.m_AppData.DataSource)
 
