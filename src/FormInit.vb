@@ -37,11 +37,19 @@ Public Class FormInit
 
     End Sub
     Private Sub FormInitThread_OnStopped(ByVal bSuccess As Boolean) Handles m_InitThread.Stopped
+        If Me.InvokeRequired Then
+            Me.BeginInvoke(New Action(Of Boolean)(AddressOf FormInitThread_OnStopped), bSuccess)
+            Return
+        End If
         ' The caller reads m_bSuccess after the form closes.
         m_bSuccess = bSuccess
         Me.Close()
     End Sub
     Private Sub FormInitThread_OnStatusUpdate(ByVal szStatus As String) Handles m_InitThread.StatusUpdate
+        If Me.InvokeRequired Then
+            Me.BeginInvoke(New Action(Of String)(AddressOf FormInitThread_OnStatusUpdate), szStatus)
+            Return
+        End If
         labelStatus.Text = szStatus
     End Sub
 End Class
