@@ -191,7 +191,7 @@ Public Class FormInitThread
             If (m_InitParam.m_AppData.SetDataSource_LongTermServer(UserName, Password, False) = False) Then
                 Dim szMessage As String
                 szMessage = String.Format("Unable to connect to Long-Term Server; Defaulting to Live server:{0}{0}{1}", vbCrLf, m_InitParam.m_AppData.m_szLastError)
-                MsgBox(szMessage, MsgBoxStyle.Information)
+                MsgBox(szMessage, MsgBoxStyle.Information Or MsgBoxStyle.MsgBoxSetForeground)
             End If
         End If
 
