@@ -59,6 +59,7 @@ Partial Public Class FormPrintTicket
 
         'Set options to last options
         CheckBox_Ticket.Checked = m_bPrintTicket
+        CheckBoxComments.Checked = m_bPrintTicketComments
         ' CheckedChanged fires only when the value changes. When this turns True, the handler
         ' checks and locks Deliveries and enables Comments, so the Comments setup above has to
         ' come first.
