@@ -11,7 +11,9 @@ Partial Public Class FormSearch
 		If m_nCheckBoxesVisible > 1 And m_ptCheckBoxPosition.Y > 0 Then
 
 			'draw a line next to the linklabels only if both can be seen (not half way)
-			e.Graphics.DrawLine(New System.Drawing.Pen(Color.Black, 4.0F), 0, 3, 0, m_ptCheckBoxPosition.Y + 2)
+			Using linePen As New System.Drawing.Pen(Color.Black, 4.0F)
+				e.Graphics.DrawLine(linePen, 0, 3, 0, m_ptCheckBoxPosition.Y + 2)
+			End Using
 		End If
 	End Sub
 
