@@ -63,7 +63,9 @@ Partial Public Class FormTicketDisplay
                         line = CType(m_QMAP.m_Distances.Item(i + 1), Point)
                         ' Fixed segments are drawn through m_pDraw rather than with XOR, so the
                         ' pop loop above never erases them.
-                        m_QMAP.m_pDraw.DrawLine(New Pen(Color.Yellow, 3), startpt, line)
+                        Using yellowPen As New Pen(Color.Yellow, 3)
+                            m_QMAP.m_pDraw.DrawLine(yellowPen, startpt, line)
+                        End Using
                     Next i
                 End If
 
@@ -249,7 +251,10 @@ Partial Public Class FormTicketDisplay
         Dim NearPoint As MapPoint = New MapPoint(near)
         Dim Buff As MapPoly = NearPoint.Buffer(0.0946969696969697, True)
         Dim g As Graphics = Map.CreateGraphics
-        g.DrawPolygon(New Pen(Color.Yellow, 1), Buff.Parts.Part(0).ToPixPointF(m_QMAP.m_MapCoords))
+        Try
+        Using buffPen As New Pen(Color.Yellow, 1)
+            g.DrawPolygon(buffPen, Buff.Parts.Part(0).ToPixPointF(m_QMAP.m_MapCoords))
+        End Using
 
         ' The reply is split on ";". Field 0 must be "OK", and each later field is one road
         ' record. At least one non-blank record is required.
@@ -303,9 +308,9 @@ Partial Public Class FormTicketDisplay
                 Dim block As MapLine = New MapLine(good(j))
                 Dim parts As String() = block.Name.Split(":")
                 ' Label is the lower of fields 0 and 2 and the higher of fields 1 and 3. These
-                ' compare as text because the parts are strings. For example, 100/198/101/199
+                ' compare by numeric value. For example, 100/198/101/199
                 ' gives "100-199".
-                Dim blocktext As String = IIf(parts(0) < parts(2), parts(0), parts(2)) & "-" & IIf(parts(1) > parts(3), parts(1), parts(3))
+                Dim blocktext As String = IIf(Val(parts(0)) < Val(parts(2)), parts(0), parts(2)) & "-" & IIf(Val(parts(1)) > Val(parts(3)), parts(1), parts(3))
                 Dim font As Font = New Font("Arial", 8.0, FontStyle.Bold)
                 Dim mysize As New SizeF(100.0, 200.0)
                 Dim myformat As New StringFormat
@@ -326,5 +331,8 @@ Partial Public Class FormTicketDisplay
             ' Repaints after all block labels have been queued.
             Map.Refresh()
         End If
+        Finally
+            g.Dispose()
+        End Try
     End Sub
 End Class
