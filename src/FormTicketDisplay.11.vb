@@ -16,8 +16,9 @@ Partial Public Class FormTicketDisplay
 		Dim near_poly As PolyMap.MapPoly = _
 				(New PolyMap.MapPoint(near, "")).Buffer(0.0946969696969697, True)
 
-		Dim g As Graphics = Map.CreateGraphics
-		g.DrawPolygon(New System.Drawing.Pen(Color.Yellow, 1), near_poly.Parts.Part(0).ToPixPointF(m_QMAP.m_MapCoords))
+		Using g As Graphics = Map.CreateGraphics, yellow_pen As New System.Drawing.Pen(Color.Yellow, 1)
+			g.DrawPolygon(yellow_pen, near_poly.Parts.Part(0).ToPixPointF(m_QMAP.m_MapCoords))
+		End Using
 
 		Dim result_shape As String, name As String = ""
 
@@ -298,12 +299,18 @@ Partial Public Class FormTicketDisplay
 					Next
 					' Xor cuts the holes out of the filled area.
 					place_area.Xor(pf)
-					g.DrawPath(New Pen(Color.Red, 3), outer_pf)
-					g.DrawPath(New Pen(Color.Red, 3), pf)
-					' A sparse hatch on a transparent background keeps the map visible under the
-					' fill.
-					g.FillRegion(New Drawing2D.HatchBrush(Drawing2D.HatchStyle.Percent10, Color.Red, Color.Transparent), place_area)
+					Using red_pen As New Pen(Color.Red, 3), hatch As New Drawing2D.HatchBrush(Drawing2D.HatchStyle.Percent10, Color.Red, Color.Transparent)
+						g.DrawPath(red_pen, outer_pf)
+						g.DrawPath(red_pen, pf)
+						' A sparse hatch on a transparent background keeps the map visible under the
+						' fill.
+						g.FillRegion(hatch, place_area)
+					End Using
+					place_area.Dispose()
+					outer_pf.Dispose()
+					pf.Dispose()
 				Next
+				g.Dispose()
 
 
 			End If
