@@ -83,6 +83,7 @@ Partial Public Class FormTicketDisplay
 
                 ImgStretch.Dispose()
                 ImgStretch = Nothing
+                imgAttr.Dispose()
             End If
         End If
 
@@ -90,8 +91,10 @@ Partial Public Class FormTicketDisplay
         If Not m_QMAP.m_ParcelHighlight.Name Is Nothing Then
             For Each MapPoints As PolyMap.MapPoints In m_QMAP.m_ParcelHighlight.Parts.Part
 
-                G.FillPolygon(New SolidBrush(Color.Cyan), MapPoints.ToPixPointF(m_QMAP.m_MapCoords))
-                G.DrawPolygon(New Pen(Color.DarkGray), MapPoints.ToPixPointF(m_QMAP.m_MapCoords))
+                Using hlBrush As New SolidBrush(Color.Cyan), hlPen As New Pen(Color.DarkGray)
+                    G.FillPolygon(hlBrush, MapPoints.ToPixPointF(m_QMAP.m_MapCoords))
+                    G.DrawPolygon(hlPen, MapPoints.ToPixPointF(m_QMAP.m_MapCoords))
+                End Using
             Next
         End If
 
@@ -100,8 +103,10 @@ Partial Public Class FormTicketDisplay
 
             For Each MapPoints As PolyMap.MapPoints In PolyMapInfo.Parts.Part
 
-                G.FillPolygon(New System.Drawing.Drawing2D.HatchBrush(Drawing2D.HatchStyle.ForwardDiagonal, Color.BlueViolet, Color.Transparent), MapPoints.ToPixPointF(m_QMAP.m_MapCoords))
-                G.DrawPolygon(New Pen(Color.DarkViolet, 3), MapPoints.ToPixPointF(m_QMAP.m_MapCoords))
+                Using parcelBrush As New System.Drawing.Drawing2D.HatchBrush(Drawing2D.HatchStyle.ForwardDiagonal, Color.BlueViolet, Color.Transparent), parcelPen As New Pen(Color.DarkViolet, 3)
+                    G.FillPolygon(parcelBrush, MapPoints.ToPixPointF(m_QMAP.m_MapCoords))
+                    G.DrawPolygon(parcelPen, MapPoints.ToPixPointF(m_QMAP.m_MapCoords))
+                End Using
 
                 If CDbl(pnlAltitude.Text) <= 500 Then
                     Dim parts As String() = PolyMapInfo.Name.Split(" ")
@@ -237,8 +242,11 @@ Partial Public Class FormTicketDisplay
         End If
         sz = G.MeasureString(label, font, m_rect, m_strFormat, Number_Of_Chars_Fitted, Number_Of_Lines_Filled)
 
-        G.FillRectangle(New SolidBrush(Color.White), x, y, sz.Width, sz.Height)
-        G.DrawString(label, font, New SolidBrush(Color.Black), x, y)
+        Using whiteBrush As New SolidBrush(Color.White), blackBrush As New SolidBrush(Color.Black)
+            G.FillRectangle(whiteBrush, x, y, sz.Width, sz.Height)
+            G.DrawString(label, font, blackBrush, x, y)
+        End Using
+        font.Dispose()
     End Sub
 
 
@@ -258,7 +266,7 @@ Partial Public Class FormTicketDisplay
             If ip = -1 Then
                 Exit Do
             End If
-            If ip + 2 > tempstring.Length Then
+            If ip + 2 >= tempstring.Length Then
                 Exit Do
             End If
             tempstring = tempstring.Replace("O'" & tempstring.Substring(ip + 2, 1), "O'" & tempstring.Substring(ip + 2, 1).ToUpper)
@@ -287,12 +295,12 @@ Partial Public Class FormTicketDisplay
                 End If
             Next
         Else
-            Dim temppart As String = Search.Text
+            Dim temppart As String = Proper(Search.Text)
             If temppart.IndexOf("*") = -1 Then
-                temppart = "*" & Search.Text.Trim & "*"
+                temppart = "*" & Proper(Search.Text.Trim) & "*"
             End If
             ReturnStr = m_AppData.m_Lanletra.GetCommand("QMBulk;instrattribs;" & State.Text & ";" & County.Text & ";roads;fullname;fullname;" & _
-                Proper(temppart) & ";False;True", True)
+                temppart & ";False;True", True)
         End If
 
         tempparts = ReturnStr.Split(";")
