@@ -379,13 +379,15 @@ Partial Public Class FormTicketDisplay
             If Dummies(1).Trim.Length > 0 Then
                 Dim Grid As MapPoly
 
-                ' The collection is keyed by Grid.Name, and Collection.Add raises an error if
-                ' two records share a name. The list text added below must equal that key for
-                ' selection to find the grid.
+                ' The collection is keyed by Grid.Name, and a second record of the same name is
+                ' skipped. The list text added below must equal that key for selection to find
+                ' the grid.
                 Me.m_QMAP.m_GridsSearched = New Collection
                 For i = 1 To Dummies.Length - 1
                     Grid = New MapPoly(Dummies(i))
-                    Me.m_QMAP.m_GridsSearched.Add(Grid, Grid.Name)
+                    If Not Me.m_QMAP.m_GridsSearched.Contains(Grid.Name) Then
+                        Me.m_QMAP.m_GridsSearched.Add(Grid, Grid.Name)
+                    End If
                 Next i
             Else
                 MsgBox("Grid " & Me.GridSearch.Text & " not found!")
