@@ -17,11 +17,11 @@ Partial Public Class FormTicketDisplay
         Dim bRemoved As Boolean
         ' RemoveAt shifts the later items down, and the For bound is fixed when the loop starts.
         ' The scan therefore restarts after each removal and stops only on a pass that removes
-        ' nothing. Every entry starting with the selected text is removed.
+        ' nothing. Every entry matching the selected text is removed.
         Do
             bRemoved = False
             For C As Integer = 0 To lstGridsSelected.Items.Count() - 1
-                If lstGridsSelected.Items.Item(C).StartsWith(sGrid) Then
+                If CStr(lstGridsSelected.Items.Item(C)) = sGrid Then
                     lstGridsSelected.Items.RemoveAt(C)
                     bRemoved = True
                     Exit For
@@ -371,7 +371,10 @@ Partial Public Class FormTicketDisplay
             ' The label goes at the top end of each vertical line, 10 pixels to its right.
             Dim dpt As PolyMap.MapPoint = New PolyMap.MapPoint(dln.Extent.Left, dln.Extent.Top, "")
             Dim pt As PointF = dpt.ToPixPointF(m_QMAP.m_MapCoords)
-            G.DrawString(dln.Name, New Font("Arial", 10, FontStyle.Bold), New SolidBrush(dln.Pen.Color), pt.X + 10, pt.Y)
+            Using fnt As New Font("Arial", 10, FontStyle.Bold), br As New SolidBrush(dln.Pen.Color)
+                G.DrawString(dln.Name, fnt, br, pt.X + 10, pt.Y)
+            End Using
+            dln.Pen.Dispose()
         Next
         ' Do horz lines
         xb = m_QMAP.m_MapCoords.DegreesToDDMMSS(m_QMAP.m_MapCoords.Bottom - 0.016666666666666666)
@@ -389,7 +392,10 @@ Partial Public Class FormTicketDisplay
             ' left side.
             Dim dpt As PolyMap.MapPoint = New PolyMap.MapPoint(dln.Extent.Left, dln.Extent.Top, "")
             Dim pt As PointF = dpt.ToPixPointF(m_QMAP.m_MapCoords)
-            G.DrawString(dln.Name, New Font("Arial", 10, FontStyle.Bold), New SolidBrush(dln.Pen.Color), pt.X + 10, pt.Y)
+            Using fnt As New Font("Arial", 10, FontStyle.Bold), br As New SolidBrush(dln.Pen.Color)
+                G.DrawString(dln.Name, fnt, br, pt.X + 10, pt.Y)
+            End Using
+            dln.Pen.Dispose()
         Next
     End Sub
 
