@@ -342,6 +342,13 @@ Partial Public Class FormTicketDisplay
             sw.Flush()
             sw.Close()
         Catch ex As Exception
+            If Not sw Is Nothing Then
+                ' The writer tries to flush again as it closes, and that can fail the same way.
+                Try
+                    sw.Dispose()
+                Catch
+                End Try
+            End If
             MsgBox(String.Format("Error Saving File:{0}{0}{1}", vbCrLf, ex.Message), MsgBoxStyle.Exclamation)
         End Try
     End Sub
