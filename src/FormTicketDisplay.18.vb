@@ -336,6 +336,7 @@ InCurrentGrids:
                                 Else
                                     Region.Xor(objPath)
                                 End If
+                                objPath.Dispose()
                             End If
                         Next
                         If Region IsNot Nothing Then
@@ -349,6 +350,13 @@ InCurrentGrids:
                             g.DrawPolygon(pen, oPoly.Parts.Part(N).ToPixPointF(m_QMAP.m_MapCoords))
                         Next
                     Next
+
+                    pen.Dispose()
+                    hatchBrush.Dispose()
+                    If Region IsNot Nothing Then
+                        Region.Dispose()
+                        Region = Nothing
+                    End If
 
                 End If
             Next
@@ -429,7 +437,9 @@ InCurrentGrids:
             result = oService.ExportMapImage(mapDesc, imageDesc)
 
             Dim stream As New MemoryStream(result.ImageData)
+            Dim oldOrthoImage As IDisposable = m_QMAP.m_OrthoImage
             m_QMAP.m_OrthoImage = System.Drawing.Bitmap.FromStream(stream)
+            If oldOrthoImage IsNot Nothing Then oldOrthoImage.Dispose()
             m_QMAP.m_VginOrtho = True
             m_QMAP.m_OrthoCoords.Top = mapRect.Top
             m_QMAP.m_OrthoCoords.Bottom = mapRect.Bottom
