@@ -363,7 +363,11 @@ Partial Public Class FormTicketDisplay
                             ' row, so every column lines up. Its Tag "000" keeps every Tag in this
                             ' list a response code string.
                             lvi = ListViewResponses.Items.Add(drw("code"))
-                            lvi.SubItems.Add(drw("name"))
+                            If IsDBNull(drw("name")) Then
+                                lvi.SubItems.Add("")
+                            Else
+                                lvi.SubItems.Add(CType(drw("name"), String))
+                            End If
                             lvi.SubItems.Add("")
                             lvi.SubItems.Add("000")
                             lvi.SubItems.Add("")
