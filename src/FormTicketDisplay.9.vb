@@ -254,12 +254,9 @@ Partial Public Class FormTicketDisplay
             ' Three flashes of 250 ms on and 250 ms off, about 1.5 seconds. The path is drawn
             ' straight on the control, so Refresh is what erases it.
             For i As Int32 = 1 To 3
-                Dim drawingPen As New Pen(Color.Red, 4)
-                Dim diagramGraphic As Graphics = Map.CreateGraphics
-                diagramGraphic.DrawPath(drawingPen, m_QMAP.m_FlashLn)
-                diagramGraphic.Dispose()
+                Map.Invoke(New MethodInvoker(AddressOf DrawFlashLn))
                 System.Threading.Thread.Sleep(250)
-                Map.Refresh()
+                Map.Invoke(New MethodInvoker(AddressOf Map.Refresh))
                 System.Threading.Thread.Sleep(250)
             Next
         End If
@@ -268,16 +265,29 @@ Partial Public Class FormTicketDisplay
         If Not m_QMAP.m_FlashPt Is Nothing AndAlso m_QMAP.m_FlashPt.PointCount > 0 Then
             ' Points flash faster, at 100 ms on and 100 ms off, about 0.6 seconds in all.
             For i As Int32 = 1 To 3
-                Dim drawingPen As New Pen(Color.Red, 3)
-                Dim diagramGraphic As Graphics = Map.CreateGraphics
-                diagramGraphic.DrawPath(drawingPen, m_QMAP.m_FlashPt)
-                diagramGraphic.Dispose()
+                Map.Invoke(New MethodInvoker(AddressOf DrawFlashPt))
                 System.Threading.Thread.Sleep(100)
-                Map.Refresh()
+                Map.Invoke(New MethodInvoker(AddressOf Map.Refresh))
                 System.Threading.Thread.Sleep(100)
             Next
         End If
 
+    End Sub
+
+    Private Sub DrawFlashLn()
+        Dim drawingPen As New Pen(Color.Red, 4)
+        Dim diagramGraphic As Graphics = Map.CreateGraphics
+        diagramGraphic.DrawPath(drawingPen, m_QMAP.m_FlashLn)
+        diagramGraphic.Dispose()
+        drawingPen.Dispose()
+    End Sub
+
+    Private Sub DrawFlashPt()
+        Dim drawingPen As New Pen(Color.Red, 3)
+        Dim diagramGraphic As Graphics = Map.CreateGraphics
+        diagramGraphic.DrawPath(drawingPen, m_QMAP.m_FlashPt)
+        diagramGraphic.Dispose()
+        drawingPen.Dispose()
     End Sub
 
     Private Sub Map_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles Map.Click
