@@ -368,7 +368,7 @@ Public Class FormTicketPrinterThread
 
         If (m_PARAM.m_AppData.m_szCenterName = "UTAH") Then TD.m_DT_Member_Contacts = TD.m_DS.Tables(9)
 
-        If (m_PARAM.m_AppData.m_szCenterName = "OUPS") Then TD.m_DT_Ticket_Places = TD.m_DS.Tables(10)
+        If (m_PARAM.m_AppData.m_szCenterName = "OUPS" And m_PARAM.m_AppData.HAVE_TICKET_TABLE("Ticket_Places", "")) Then TD.m_DT_Ticket_Places = TD.m_DS.Tables(10)
 
 
 		Return TD
@@ -654,7 +654,7 @@ Public Class FormTicketPrinterThread
 
             For Index As Integer = 0 To aryStreets.Count - 1
                 Dim linevals() As String = aryStreets(Index).Split(",")(0).Split(":")
-                nAddress = Long.Parse(szAddress)
+                If (Long.TryParse(szAddress, nAddress) = False) Then Return False
                 ' An address matches if it falls in either side's range, in either direction, so
                 ' ranges stored high-to-low also match. The first matching segment in sorted order
                 ' wins.
@@ -869,6 +869,8 @@ Public Class FormTicketPrinterThread
                 ' A map error cancels the rest of this ticket's print job, not just the map.
                 e.Cancel = True
                 e.HasMorePages = False
+                If (PB.Image Is Nothing = False) Then PB.Image.Dispose() : PB.Image = Nothing
+                PB.Dispose()
                 Exit Sub
 
             End If
