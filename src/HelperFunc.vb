@@ -114,6 +114,7 @@ Public Class HelperFunc
         backgraphics = Graphics.FromImage(picrotated)
         backgraphics.DrawImage(b1, parallelogram)
         backgraphics.Dispose()
+        b1.Dispose()
 
         Return picrotated
 
@@ -594,6 +595,7 @@ Public Class HelperFunc
         'Draw the result onto the output bitmap
         backgraphics = Graphics.FromImage(picrotated)
         backgraphics.DrawImage(b1, parallelogram)
+        backgraphics.Dispose()
 
         Return picrotated
     End Function
