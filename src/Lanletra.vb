@@ -24,15 +24,16 @@ Public Class Lanletra
 
     Public Shared Function ParsleyEx(ByVal szHost As String, ByVal nPort As Integer, ByRef szError As String) As Boolean
         Try
-            Dim client As New WebClient()
-            Dim request As String = _
-                String.Format("http://{0}:{1}/parsley", szHost, nPort)
+            Using client As New WebClient()
+                Dim request As String = _
+                    String.Format("http://{0}:{1}/parsley", szHost, nPort)
 
-            Dim stream As Stream = client.OpenRead(request)
-            Dim reader As New StreamReader(stream)
-            reader.ReadToEnd()
-            reader.Close()
-            stream.Close()
+                Using stream As Stream = client.OpenRead(request)
+                    Using reader As New StreamReader(stream)
+                        reader.ReadToEnd()
+                    End Using
+                End Using
+            End Using
 
             Return True     ' ok, server is reacheable and running
 
@@ -141,6 +142,7 @@ Public Class Lanletra
                 client.Dispose()
             End If
         End If
+        Return True
     End Function
 
     Private Shared Function Base64String(ByVal szInputText As String) As String
@@ -393,7 +395,7 @@ Public Class Lanletra
                 True, _
                 Date.Now.ToUniversalTime.ToString & " GMT;" & account & ";" & password & _
                 ";QMcmd;" & _
-                "zoom;" & (map.Width + 3) & ";" & (map.Height + 4) & ";" & state & ";" & county & ";" & lat & ";" & lon & ";" & altitude & ";mrsid" _
+                "zoom;" & (map.Width + 3) & ";" & (map.Height + 4) & ";" & state & ";" & county & ";" & lat.ToString(System.Globalization.CultureInfo.InvariantCulture) & ";" & lon.ToString(System.Globalization.CultureInfo.InvariantCulture) & ";" & altitude & ";mrsid" _
             )
 
         Dim client As WebClient
@@ -457,10 +459,10 @@ Public Class Lanletra
             End Try
 
             parts = parts(2).Split(","c)
-            mapcoords.Top = CDbl(parts(0))
-            mapcoords.Bottom = CDbl(parts(1))
-            mapcoords.Left = CDbl(parts(2))
-            mapcoords.Right = CDbl(parts(3))
+            mapcoords.Top = Double.Parse(parts(0), System.Globalization.CultureInfo.InvariantCulture)
+            mapcoords.Bottom = Double.Parse(parts(1), System.Globalization.CultureInfo.InvariantCulture)
+            mapcoords.Left = Double.Parse(parts(2), System.Globalization.CultureInfo.InvariantCulture)
+            mapcoords.Right = Double.Parse(parts(3), System.Globalization.CultureInfo.InvariantCulture)
             mapcoords.XtoLon = mapcoords.Width / map.Width
             mapcoords.YtoLat = mapcoords.Height / map.Height
         End If
