@@ -47,10 +47,10 @@ Public Class ListViewColumnSorter
                 Result = m_ObjectCompare.Compare(ListViewX.SubItems(m_ColumnToSort).Text, ListViewY.SubItems(m_ColumnToSort).Text)
 
             Case ListViewColumnSorterCompareType.NumericCompare
-                're-parse strings into integers - compare as numbers 
-                x_Int = Val(ListViewX.SubItems(m_ColumnToSort).Text)
-                y_Int = Val(ListViewY.SubItems(m_ColumnToSort).Text)
-                Result = x_Int.CompareTo(y_Int)
+                're-parse strings into doubles - compare as numbers 
+                Dim x_Num As Double = Val(ListViewX.SubItems(m_ColumnToSort).Text)
+                Dim y_Num As Double = Val(ListViewY.SubItems(m_ColumnToSort).Text)
+                Result = x_Num.CompareTo(y_Num)
 
             Case ListViewColumnSorterCompareType.DateTimeCompare
                 ' Perform date comparison using value with DateTime types 
