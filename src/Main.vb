@@ -37,6 +37,7 @@ Module Main
 
     Public Sub Start()
         Dim currentDomain As AppDomain = AppDomain.CurrentDomain
+        RemoveHandler currentDomain.UnhandledException, AddressOf OnUnhandledException
         AddHandler currentDomain.UnhandledException, AddressOf OnUnhandledException
 
         AddHandler Application.ThreadException, AddressOf OnGuiUnhandledException
@@ -98,12 +99,13 @@ Module Main
             'exits without running catches/finalies
 
         Else
+            Dim oldThread As Threading.Thread = StartFormThread
+            h()
             Try
-                StartFormThread.Abort()
+                oldThread.Abort()
             Catch ex As Exception
 
             End Try
-            h()
         End If
     End Sub
 
@@ -157,7 +159,9 @@ Module Main
                     If args(0).ToLower = "web_port" Then port = args(1)
                 End While
                 sr.Close()
-                host = host.Substring(0, host.IndexOf("/", 7)).Substring(7)  'remove protocol from host for logging
+                Dim slash As Integer = host.IndexOf("/", 7)
+                If slash < 0 Then slash = host.Length
+                host = host.Substring(0, slash).Substring(7)  'remove protocol from host for logging
             End If
 
             Return host & ":" & port
