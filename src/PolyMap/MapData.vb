@@ -72,7 +72,7 @@ Namespace PolyMap
             Sec = Int((AbsCoord - Degrees - Min / 60) * 3600)
             Arcmin = AbsCoord - Degrees - Min / 60 - Sec / 3600
             Degrees = Degrees * System.Math.Sign(coord)
-            Return Degrees & ";" & Min & ";" & Sec & ";" & Arcmin
+            Return If(coord < 0 AndAlso Degrees = 0, "-", "") & Degrees & ";" & Min & ";" & Sec & ";" & Arcmin
         End Function
         ''' <summary>
         ''' Expects exactly four ';' fields and returns 0 otherwise. The last field is added as
@@ -83,7 +83,7 @@ Namespace PolyMap
             Dim Parts() As String = coord.Split(New Char() {";"c})
             If Parts.Length <> 4 Then Return 0
             Degrees = CInt(Parts(0))
-            If Degrees < 0 Then
+            If Degrees < 0 OrElse Parts(0).Trim().StartsWith("-") Then
                 Return -(Math.Abs(Degrees) + CDbl(Parts(1)) / 60 + CDbl(Parts(2)) / 3600 + CDbl(Parts(3)))
             Else
                 Return CDbl(Degrees) + CDbl(Parts(1)) / 60 + CDbl(Parts(2)) / 3600 + CDbl(Parts(3))
@@ -188,7 +188,7 @@ Namespace PolyMap
             Return Math.Sqrt(xdistance ^ 2.0# + ydistance ^ 2.0#)
         End Function
         Public Overrides Function ToString() As String
-            Return X & "," & Y
+            Return X.ToString(System.Globalization.CultureInfo.InvariantCulture) & "," & Y.ToString(System.Globalization.CultureInfo.InvariantCulture)
         End Function
         ''' <summary>
         ''' Val reads only '.' as the decimal point and gives 0 for text that is not numeric. A
@@ -294,7 +294,7 @@ Namespace PolyMap
             phi1 = degrees_to_radians(Y)
             phi2 = degrees_to_radians(Point.Y)
             dtheta = degrees_to_radians(X - Point.X)
-            Return 69.046764 * radians_to_degrees(System.Math.Acos(System.Math.Sin(phi1) * System.Math.Sin(phi2) + System.Math.Cos(phi1) * System.Math.Cos(phi2) * System.Math.Cos(dtheta)))
+            Return 69.046764 * radians_to_degrees(System.Math.Acos(System.Math.Min(1.0, System.Math.Max(-1.0, System.Math.Sin(phi1) * System.Math.Sin(phi2) + System.Math.Cos(phi1) * System.Math.Cos(phi2) * System.Math.Cos(dtheta)))))
         End Function
         ''' <summary>
         ''' The radius is 6371 * 0.62137119, about 3958.76 miles, so about 69.09 miles moves one
