@@ -72,10 +72,10 @@ Namespace PolyMap
             Dim value As MapPoint = New MapPoint()
             ' Subtracting 1 undoes the 1-based column. Columns past 180 degrees are moved back to
             ' negative longitude, while exactly 180 stays +180. Example: 20822161 gives column
-            ' offset 86160, and 86160 / 240 = 359, shifted to X = -1. Int(20822161 / 86400) = 240
-            ' gives Y = 1.
+            ' offset 86160, and 86160 / 240 = 359, shifted to X = -1. For positive numbers the 1 is
+            ' also removed before the row is taken: Int(20822160 / 86400) = 240 gives Y = 1.
             value.X = CDbl(IIf(((Math.Abs(Curmap) - 1) Mod 86400) / 240 > 180, ((Math.Abs(Curmap) - 1) Mod 86400) / 240 - 360, ((Math.Abs(Curmap) - 1) Mod 86400) / 240))
-            value.Y = (Int(Curmap / 86400)) / 240
+            value.Y = (Int((Curmap - Math.Max(Math.Sign(Curmap), 0)) / 86400)) / 240
 
             Get_Grid_Lower_Left = value
         End Function
@@ -1119,7 +1119,7 @@ Namespace PolyMap
         Public Function ReadInt32BEs(ByVal n As Integer) As Integer()
             Dim B(n * 4) As Byte
             Dim I As Integer
-            Dim ix(n) As Integer
+            Dim ix(n - 1) As Integer
             B = ReadBytes(n * 4)
             For I = 0 To n - 1
                 ' Each 4-byte group is reversed in place at offset I * 4 before it is converted.
