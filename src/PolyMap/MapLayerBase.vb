@@ -451,7 +451,7 @@ Public MustInherit Class MapLayerBase
 
         ' Level III 
         bwdbf.Write(CByte(3))
-        bwdbf.Write(CByte(Year(Now()) Mod 100))
+        bwdbf.Write(CByte(Year(Now()) - 1900))
         bwdbf.Write(CByte(Month(Now())))
         bwdbf.Write(CByte(Microsoft.VisualBasic.DateAndTime.Day(Now())))
         bwdbf.Write(CInt(rowcount))
@@ -490,7 +490,7 @@ Public MustInherit Class MapLayerBase
             ' fieldlength must fit in one byte here, which is why ThrowIfInvalid caps width at
             ' 255.
             bwdbf.Write(CByte(mls.fields(k).fieldlength))
-            bwdbf.Write(CByte(0))
+            bwdbf.Write(CByte(mls.fields(k).fielddecimalcount))
             For j = 1 To 14
                 bwdbf.Write(CByte(0))
             Next
@@ -624,7 +624,7 @@ Public MustInherit Class MapLayerBase
                 Next
             Case shapetypes.multipoint
                 bwshp.WriteInt32BE(CInt(recnum + 1))
-                bwshp.WriteInt32BE(CInt(48 + 16 * CType(shape, MapPoints).Points.Length) \ 2) ' Rec length
+                bwshp.WriteInt32BE(CInt(40 + 16 * CType(shape, MapPoints).Points.Length) \ 2) ' Rec length
                 bwshp.Write(CInt(8)) ' 8 is MultiPoint
                 bwshp.Write(CDbl(extent.Left))
                 bwshp.Write(CDbl(extent.Bottom))
@@ -636,7 +636,7 @@ Public MustInherit Class MapLayerBase
                     bwshp.Write(CDbl(j.X))
                     bwshp.Write(CDbl(j.Y))
                 Next
-                recordlength = CInt(48 + 16 * CType(shape, MapPoints).Points.Length)
+                recordlength = CInt(40 + 16 * CType(shape, MapPoints).Points.Length)
 
             Case Else
                 Throw New System.Exception("Unknown/Unsupported shapetype")
