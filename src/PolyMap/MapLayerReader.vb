@@ -18,16 +18,25 @@ Namespace PolyMap
                 shpfs.Close()
                 Throw New Exception(msg)
             End If
-            shxfs = New System.IO.FileStream(filename & ".shx", System.IO.FileMode.Open, System.IO.FileAccess.Read, System.IO.FileShare.Read)
-            shxbr = New BinaryReaderExtended(shxfs)
-            indexhdr = GetHeader(shxbr)
-            dbffs = New System.IO.FileStream(filename & ".dbf", System.IO.FileMode.Open, System.IO.FileAccess.Read, System.IO.FileShare.Read)
-            dbfbr = New BinaryReaderExtended(dbffs)
-            dbhdr = GetDbHeader(dbfbr)
-            ' One slot per field, reused for every record read by getdbf.
-            ReDim RecordAttribs(dbhdr.numflds - 1)
-            skip_instead_of_remove_index = False
-            open_spatial_indexs()
+            Try
+                shxfs = New System.IO.FileStream(filename & ".shx", System.IO.FileMode.Open, System.IO.FileAccess.Read, System.IO.FileShare.Read)
+                shxbr = New BinaryReaderExtended(shxfs)
+                indexhdr = GetHeader(shxbr)
+                dbffs = New System.IO.FileStream(filename & ".dbf", System.IO.FileMode.Open, System.IO.FileAccess.Read, System.IO.FileShare.Read)
+                dbfbr = New BinaryReaderExtended(dbffs)
+                dbhdr = GetDbHeader(dbfbr)
+                ' One slot per field, reused for every record read by getdbf.
+                ReDim RecordAttribs(dbhdr.numflds - 1)
+                skip_instead_of_remove_index = False
+                open_spatial_indexs()
+            Catch
+                ' The caller gets no object to close, so the streams opened so far are released.
+                If Not dbffs Is Nothing Then dbffs.Close()
+                If Not shxfs Is Nothing Then shxfs.Close()
+                shpfs.Close()
+                close_indexs()
+                Throw
+            End Try
             ' With no search set, this loads record 0 so the current record is readable right
             ' after construction; an empty layer leaves eof True.
             FindFirst()
@@ -350,7 +359,7 @@ Namespace PolyMap
                         getdbf()
                         If IE Is Nothing OrElse IE.eval(dbhdr, RecordAttribs) Then
                             get_the_shape()
-                            If check_the_shape() Then Return True
+                            If SearchShape Is Nothing OrElse check_the_shape() Then Return True
                         End If
                     End If
                     If skip_instead_of_remove_index Then
@@ -602,7 +611,7 @@ Namespace PolyMap
             Dim lower As Integer = 0
             Dim upper As Integer = number_of_shapes - 1
             Dim candidate As Integer
-            Dim fs As New System.IO.FileStream(filename & ".di" & CStr(attribindex), IO.FileMode.Open)
+            Dim fs As New System.IO.FileStream(filename & ".di" & CStr(attribindex), IO.FileMode.Open, IO.FileAccess.Read, IO.FileShare.Read)
             sr = New System.IO.BinaryReader(fs)
             ' Each .di entry is w characters then a 4-byte record number, after an 8-byte header;
             ' seeking by this length holds only while every stored character took one byte.
@@ -715,7 +724,7 @@ Namespace PolyMap
             Implements IComparable
             Function CompareTo(ByVal obj As Object) As Integer Implements System.IComparable.CompareTo
                 If value <> obj.value Then
-                    Return value.CompareTo(obj.value)
+                    Return String.CompareOrdinal(value, CStr(obj.value))
                 Else
                     Return recno.CompareTo(obj.recno)
                 End If
