@@ -69,13 +69,19 @@ Namespace PolyMap
             shpfs.Seek(0, SeekOrigin.End)
             shpbw = New BinarywriterExtended(shpfs)
 
-            dbffs = New FileStream(filename_to_append_to & ".dbf", FileMode.Open)
-            dbffs.Seek(0, SeekOrigin.End)
-            dbfbw = New BinarywriterExtended(dbffs)
+            Try
+                dbffs = New FileStream(filename_to_append_to & ".dbf", FileMode.Open)
+                dbffs.Seek(0, SeekOrigin.End)
+                dbfbw = New BinarywriterExtended(dbffs)
 
-            shxfs = New FileStream(filename_to_append_to & ".shx", FileMode.Open)
-            shxfs.Seek(0, SeekOrigin.End)
-            shxbw = New BinarywriterExtended(shxfs)
+                shxfs = New FileStream(filename_to_append_to & ".shx", FileMode.Open)
+                shxfs.Seek(0, SeekOrigin.End)
+                shxbw = New BinarywriterExtended(shxfs)
+            Catch
+                shpfs.Close()
+                If dbffs IsNot Nothing Then dbffs.Close()
+                Throw
+            End Try
 
             delete_indexes(filename_to_append_to)
 
@@ -155,7 +161,7 @@ Namespace PolyMap
             If fileextent Is Nothing Then
                 fileextent = RecordExtent
                 shapeOK = True
-            Else
+            ElseIf RecordExtent IsNot Nothing Then
 
                 If fileextent.Left > RecordExtent.Left Then fileextent.Left = RecordExtent.Left : shapeOK = True
                 If fileextent.Right < RecordExtent.Right Then fileextent.Right = RecordExtent.Right : shapeOK = True
@@ -193,7 +199,7 @@ Namespace PolyMap
             For fc = 0 To NumberOfAttributes - 1
                 ' Shorter values are padded with Chr(0) to the field width. Longer values are cut
                 ' to the field width by the loop below.
-                tempval = attrib(fc).PadRight(MLS.fields(fc).fieldlength, Chr(0))
+                tempval = (attrib(fc) & "").PadRight(MLS.fields(fc).fieldlength, Chr(0))
                 For i = 0 To MLS.fields(fc).fieldlength - 1
                     dbfbw.Write(CByte(Asc(tempval.Substring(i, 1))))
                 Next
