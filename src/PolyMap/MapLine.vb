@@ -247,6 +247,7 @@ TryAgain:
             If ps.Points.Length = 0 Then Return Nothing
             If ps.Points.Length = 1 Then Return New MapPoint(ps.Points(0), "")
             Dim TotalLength As Double = ps.LengthInMiles(ClosePoly)
+            If TotalLength = 0 Then Return New MapPoint(ps.Points(0), "")
             Dim RunningLength As Double = 0
             Dim h As Double
             Dim j As Integer = 0
@@ -431,11 +432,11 @@ TryAgain:
                 ReDim Ans.Parts.Part(0).Points(a.Points.Length + b.Points.Length - 1)
 
                 For j As Integer = b.Points.Length - 1 To 0 Step -1
-                    Ans.Parts.Part(0).Points(b.Points.Length - 1 - j) = New MapPoint(b.Points(j), "")
+                    Ans.Parts.Part(0).Points(a.Points.Length + b.Points.Length - 1 - j) = New MapPoint(b.Points(j), "")
                 Next j
 
                 For i As Integer = 0 To a.Points.Length - 1
-                    Ans.Parts.Part(0).Points(b.Points.Length + i) = New MapPoint(a.Points(i), "")
+                    Ans.Parts.Part(0).Points(i) = New MapPoint(a.Points(i), "")
                 Next i
             Else
                 ' Neither pairing is within tolerance, so both parts are returned unchanged as two
