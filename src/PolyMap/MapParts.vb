@@ -38,7 +38,8 @@ Public Class MapParts
         Erase Part
     End Sub
     Public Function Count() As Integer
-        ' Part must be set; Clear leaves it Nothing.
+        ' Clear leaves Part Nothing, which counts as zero.
+        If Part Is Nothing Then Return 0
         Count = UBound(Part) + 1
     End Function
     '****************Convert To Line Segment******************
@@ -46,6 +47,7 @@ Public Class MapParts
         Dim ls() As MapLineSegment
         ' Concatenates each part's segments in part order. Wrap edges stay within a part and never
         ' join two parts, and the result is Nothing when there are no segments.
+        If Part Is Nothing Then Return Nothing
         For Each p As MapPoints In Part
             Dim lss() As MapLineSegment = p.ToLineSegments(ClosePoly)
             For Each ls0 As MapLineSegment In lss
