@@ -340,7 +340,7 @@ Public Class MapPoints
     End Function
 
     Public Overrides Function ToString() As String
-        If Points.Length = 0 Then
+        If Points Is Nothing OrElse Points.Length = 0 Then
             Return ""
         End If
         Dim sb As New Text.StringBuilder
