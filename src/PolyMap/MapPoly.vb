@@ -246,7 +246,7 @@ Namespace PolyMap
 
             Dim temp As MapPoly = poly.Difference(Me)
 
-            Return (temp.Parts.Part Is Nothing)
+            Return (temp Is Nothing OrElse temp.Parts.Part Is Nothing)
 
         End Function
 
@@ -347,7 +347,7 @@ Namespace PolyMap
         Private Function _DistanceTo(ByVal poly As MapPoly, Optional ByVal InMiles As Boolean = False) As Double
             Dim ThisDistance As Double
             Dim myLines As MapLineSegment() = Me.Parts.ToLineSegments(Me.ClosePoly)
-            Dim otherLines As MapLineSegment() = poly.Parts.ToLineSegments(False)
+            Dim otherLines As MapLineSegment() = poly.Parts.ToLineSegments(poly.ClosePoly)
             ThisDistance = IIf(InMiles, myLines(0).DistanceToInMiles(otherLines(0)), myLines(0).DistanceTo(otherLines(0)))
             Dim rtnDistance As Double = ThisDistance
             For Each myLine As MapLineSegment In myLines
@@ -594,7 +594,7 @@ NewAttempt:
         ''' parts are returned.
         ''' </summary>
         Function Union(ByVal poly As MapPoly) As MapPoly
-            Dim returnPoly As New MapPoly(Parts)
+            Dim returnPoly As New MapPoly(New MapParts(Parts, Name))
             returnPoly.Name = Name
             Dim iLimit As Integer = returnPoly.Parts.Count
             If Not poly Is Nothing Then
@@ -644,7 +644,7 @@ NewAttempt:
                     thisPart += 1
                 End If
             Next
-            ReDim Preserve Parts.Part(thisPart - 1)
+            ReDim Preserve returnPoly.Parts.Part(thisPart - 1)
             If returnPoly.Parts.Part Is Nothing Then
                 Return Nothing
             Else
@@ -913,7 +913,7 @@ NewAttempt:
                     ' Each grid cell is clipped to Me, and a clip of several parts yields one
                     ' MapPoly per piece.
                     Intersected = newpoly.Intersection(Me)
-                    If Not Intersected.Parts.Part Is Nothing Then
+                    If Not Intersected Is Nothing AndAlso Not Intersected.Parts.Part Is Nothing Then
                         If Intersected.Parts.Count > 1 Then
                             For ThisPart As Integer = 0 To Intersected.Parts.Count - 1
                                 Partition.Add(New MapPoly(New MapParts(Intersected.Parts.Part(ThisPart))))
@@ -969,7 +969,7 @@ NewAttempt:
                     newpoly = New MapPoly
                     newpoly.Parts.Add(newpts)
                     Intersected = newpoly.Intersection(Me)
-                    If Not Intersected.Parts.Part Is Nothing Then
+                    If Not Intersected Is Nothing AndAlso Not Intersected.Parts.Part Is Nothing Then
                         If Intersected.Parts.Count > 1 Then
                             For ThisPart As Integer = 0 To Intersected.Parts.Count - 1
                                 Partition.Add(New MapPoly(New MapParts(Intersected.Parts.Part(ThisPart))))
