@@ -72,6 +72,7 @@ Public Class MapShape
                 Segs(UBound(Segs)) = nmls
             Next
         Next
+        If Segs Is Nothing Then Return False
         For i1 As Integer = 0 To UBound(Segs) - 1
             For i2 As Integer = i1 + 1 To UBound(Segs)
                 If Segs(i1).Intersects(Segs(i2)) Then
@@ -125,7 +126,7 @@ Public Class MapShape
         For Each mp As MapPoints In Parts.Part
             Dim pb As New Text.StringBuilder
             For Each p As MapPoint In mp.Points
-                pb.Append("," & p.X & "," & p.Y)
+                pb.Append("," & p.X.ToString(Globalization.CultureInfo.InvariantCulture) & "," & p.Y.ToString(Globalization.CultureInfo.InvariantCulture))
             Next
             b.Append(":" & pb.ToString.Substring(1))
         Next
@@ -142,7 +143,7 @@ Public Class MapShape
             Dim c As New MapPoints
             Dim sPts() As String = sPart.Split(","c)
             For i As Integer = 0 To UBound(sPts) Step 2
-                Dim p As New MapPoint(CDbl(sPts(i)), CDbl(sPts(i + 1)), "")
+                Dim p As New MapPoint(Double.Parse(sPts(i), Globalization.CultureInfo.InvariantCulture), Double.Parse(sPts(i + 1), Globalization.CultureInfo.InvariantCulture), "")
                 c.Add(p)
             Next
             Parts.Add(c)
@@ -290,7 +291,7 @@ Public Class MapShape
         Next
     End Sub
     Public Function IntersectsAt(Point As MapPoint) As MapPoint
-        For Each mls As MapLineSegment In Parts.ToLineSegments(False)
+        For Each mls As MapLineSegment In Parts.ToLineSegments(ClosePoly)
             ' Only an exact zero distance counts, so there is no tolerance.
             If Point.DistanceTo(mls) = 0.0 Then Return Point
         Next
@@ -316,8 +317,8 @@ Public Class MapShape
     End Function
     Public Function IntersectsAt(Polygon As MapPoly) As MapPoints
         Dim mps As New MapPoints
-        For Each mls As MapLineSegment In Parts.ToLineSegments(False)
-            For Each mlsL As MapLineSegment In Polygon.Parts.ToLineSegments(False)
+        For Each mls As MapLineSegment In Parts.ToLineSegments(ClosePoly)
+            For Each mlsL As MapLineSegment In Polygon.Parts.ToLineSegments(Polygon.ClosePoly)
                 Dim mp As MapPoint = mls.IntersectsLineAt(mlsL)
                 If Not mp Is Nothing Then mps.Add(mp)
             Next
