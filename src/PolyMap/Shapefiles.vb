@@ -23,8 +23,11 @@ public Class Shapefiles : inherits MapLayerBase
 		dtReview.Columns.Add("ShapeType", GetType(Int32))
 		dtReview.Columns.Add("Shape", GetType(System.Object))
 
-		Dim fsdb As New FileStream(name & ".dbf", FileMode.Open)
-		Dim brdb As New BinaryReaderExtended(fsdb)
+		Dim fsdb As FileStream = Nothing
+		Dim brdb As BinaryReaderExtended = Nothing
+		Try
+		fsdb = New FileStream(name & ".dbf", FileMode.Open)
+		brdb = New BinaryReaderExtended(fsdb)
 		Dim dbhdr As dbheader = GetDbHeader(brdb)
 
 		Dim i As Int32
@@ -52,10 +55,12 @@ public Class Shapefiles : inherits MapLayerBase
 
 			ds.Tables(0).Rows.Add(dr)
 		Loop
+		Finally
 		br.Close()
 		fs.Close()
-		brdb.Close()
-		fsdb.Close()
+		If (Not brdb Is Nothing) Then brdb.Close()
+		If (Not fsdb Is Nothing) Then fsdb.Close()
+		End Try
 		return ds
 		
 	End Function
@@ -69,6 +74,7 @@ public Class Shapefiles : inherits MapLayerBase
 		Dim bdbw As New BinarywriterExtended(dbf)
 
 
+		Try
 		Dim ymax, ymin, xmax, xmin As Double
 
 
@@ -158,7 +164,7 @@ public Class Shapefiles : inherits MapLayerBase
 
 
 				bw.WriteInt32BE(numshapes + 1)
-				bw.WriteInt32BE((56 + (16 * j)) \ 2)
+				bw.WriteInt32BE((48 + (16 * j)) \ 2)
 
 				bw.Write(5)
 				bw.Write(ymax)
@@ -187,16 +193,18 @@ public Class Shapefiles : inherits MapLayerBase
 					Next
 				Next k
 
-				bxw.WriteInt32BE(CInt((56 + (j * 16)) / 2))
+				bxw.WriteInt32BE(CInt((48 + (j * 16)) / 2))
 				numvtx = numvtx + j
 				numshapes = numshapes + 1
 			End If
 
 		Next
 
+		Finally
 		shp.Close()
 		shx.Close()
 		dbf.Close()
+		End Try
 
 		If (Not twinkler Is Nothing) Then
 			twinkler.Text = "done: " & CStr(ds.Tables(0).Rows.Count - 1)
@@ -227,6 +235,7 @@ public Class Shapefiles : inherits MapLayerBase
 		Dim dbf As New FileStream(filename & ".dbf", FileMode.Create)
 		Dim bdbw As New BinarywriterExtended(dbf)
 
+		Try
 		Dim shapetype As Int32
 		Dim FileLen As int32
 		shapetype = 0
@@ -312,6 +321,7 @@ public Class Shapefiles : inherits MapLayerBase
 
 
 		Dim hdr As New MapLayerStructure
+		hdr.tablecode = shapetype
 		Dim col As Int32
 		For col = 2 To ds.Tables(0).Columns.Count - 1
 			hdr.add_attrib(ds.Tables(0).Columns(col).ColumnName, fieldlen(col))
@@ -350,9 +360,11 @@ public Class Shapefiles : inherits MapLayerBase
 		Next
 
 		bdbw.Write(CByte(26))
+		Finally
 		shp.Close()
 		shx.Close()
 		dbf.Close()
+		End Try
 
 		If (Not twinkler Is Nothing) Then
 			twinkler.Text = "done: " & CStr(ds.Tables(0).Rows.Count - 1)
@@ -665,7 +677,7 @@ public Class Shapefiles : inherits MapLayerBase
 					checkcounts(row, loc + 4, 0, Points)
 
 					Dim mpOut As New MapPoints
-					mpOut.Points = New MapPoint(Points) {}
+					mpOut.Points = New MapPoint(Points - 1) {}
 
 					Dim i As Int32
 					For i = 0 To Points - 1
