@@ -340,7 +340,7 @@ Public Class MapLineSegment
 
     Public Overrides Function ToString() As String
 
-        Return Me.Point1.X & "," & Me.Point1.Y & "," & Me.Point2.X & "," & Me.Point2.Y
+        Return Me.Point1.X.ToString(System.Globalization.CultureInfo.InvariantCulture) & "," & Me.Point1.Y.ToString(System.Globalization.CultureInfo.InvariantCulture) & "," & Me.Point2.X.ToString(System.Globalization.CultureInfo.InvariantCulture) & "," & Me.Point2.Y.ToString(System.Globalization.CultureInfo.InvariantCulture)
     End Function
 
     Public Sub FromString(ByVal StringVal As String)
@@ -387,8 +387,8 @@ Public Class MapLineSegment
         ReDim ptarr(2)
         counter = 0
         ' Only X ranges are compared (Y ranges when Me is vertical), and nothing checks that the
-        ' segments share a line. A candidate is skipped only when it equals the first point
-        ' stored.
+        ' segments share a line. A candidate is skipped when it equals the first point stored
+        ' or when all three slots are already filled.
         If Me.Point1.X <> Me.Point2.X Then
             If between(Me.Point1.X, Line2.Point1.X, Line2.Point2.X) Then
                 If (counter = 0) OrElse Not ptarr(0).Equals(Me.Point1) Then
@@ -409,7 +409,7 @@ Public Class MapLineSegment
                 End If
             End If
             If between(Line2.Point2.X, Me.Point1.X, Me.Point2.X) Then
-                If counter = 0 OrElse Not ptarr(0).Equals(Line2.Point2) Then
+                If counter < 3 AndAlso (counter = 0 OrElse Not ptarr(0).Equals(Line2.Point2)) Then
 					ptarr(counter) = Line2.Point2
                     counter = counter + 1
                 End If
@@ -434,7 +434,7 @@ Public Class MapLineSegment
                 End If
             End If
             If between(Line2.Point2.Y, Me.Point1.Y, Me.Point2.Y) Then
-                If counter = 0 OrElse Not ptarr(0).Equals(Line2.Point2) Then
+                If counter < 3 AndAlso (counter = 0 OrElse Not ptarr(0).Equals(Line2.Point2)) Then
 					ptarr(counter) = Line2.Point2
                     counter = counter + 1
                 End If
@@ -630,7 +630,8 @@ Public Class MapLineSegment
 	''' <summary>
 	''' p1 and p2 are opposite corners of the clip box. t0 and t1 are positions along Me, 0 at
 	''' Point1 and 1 at Point2, and are not limited to 0..1. A vertical Me is clipped on Y only and
-	''' a horizontal one on X only.
+	''' a horizontal one on X only. A diagonal one whose X and Y positions do not overlap gives
+	''' Nothing.
 	''' </summary>
 	Public Function ClipLine(ByVal p1 As MapPoint, ByVal p2 As MapPoint) As MapLineSegment
 		Dim t0, t1 As Double
@@ -659,6 +660,9 @@ Public Class MapLineSegment
                 Dim t0y1 As Double = System.Math.Max(System.Math.Min(t0, t1), System.Math.Min(y1, y2))
                 t1 = System.Math.Min(System.Math.Max(t0, t1), System.Math.Max(y1, y2))
                 t0 = t0y1
+                If t0 > t1 Then
+                    Return Nothing
+                End If
             End If
 		End If
 		ClipLine = New MapLineSegment(New MapPoint(Me.Point1.X + (t0 * (Me.Point2.X - Me.Point1.X)), Me.Point1.Y + (t0 * (Me.Point2.Y - Me.Point1.Y))), New MapPoint(Me.Point1.X + (t1 * (Me.Point2.X - Me.Point1.X)), Me.Point1.Y + (t1 * (Me.Point2.Y - Me.Point1.Y))))
