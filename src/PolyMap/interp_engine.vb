@@ -30,7 +30,7 @@ Namespace PolyMap
         End Property
 
         Public Function print() As String
-            ie0.print()
+            Return ie0.print()
         End Function
 
         Public Function eval(ByRef sf As Shapefiles, ByVal row As Integer) As Boolean
