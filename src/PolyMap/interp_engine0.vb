@@ -96,7 +96,7 @@ Public Class interp_engine0
                 q.Dequeue()
                 ' The negation takes a whole expression, not one term, so "-A=1 & B=2" means -(A=1
                 ' & B=2).
-                left.parse(q)
+                If Not left.parse(q) Then Return False
                 Return True
             Case token.tokentype.term
                 logical_op = IE_logical_op.op_term
