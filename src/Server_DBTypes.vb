@@ -187,13 +187,13 @@ Public Class CTicketPriority
 			' non-numeric text throws.
 			m_nHoursStart = CInt(CStr(DR("hours_start")))
 		Else
-			m_nHoursStart = CInt("")
+			m_nHoursStart = 0
 		End If
 
 		If (IsDBNull(DR("hours_end")) = False) Then
 			m_nHoursEnd = CInt(CStr(DR("hours_end")))
 		Else
-			m_nHoursEnd = CInt("")
+			m_nHoursEnd = 0
 		End If
 	End Sub
 
