@@ -309,7 +309,7 @@ Public Class CTicketListPrintData
 			' Average width of one character of the fixed-pitch font. With width 80 and 400 left,
 			' 50 characters fit per line.
 			sz = G.MeasureString("ABCDEFGHIJ", m_FontDetail)
-			nCharsPerLine = CInt((nPageWidth - nX) / CInt(sz.Width / 10.0F))
+			nCharsPerLine = CInt((nOffsetX + nPageWidth - nX) / CInt(sz.Width / 10.0F))
 
 			szOut = HelperFunc.WordWrap(nCharsPerLine, szDescription)
 
