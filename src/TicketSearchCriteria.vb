@@ -143,7 +143,9 @@ Public Class TicketSearchCriteria
 		Me.m_bit_On_Going_Job = 0
 		Me.m_bit_RR = 0
 		Me.m_bit_Meet = 0
+		Me.m_bit_Polygon = 0
 		Me.m_bit_Premarked = 0
+		Me.m_nVerified = 0
 
 		Me.m_COLUMNS.Clear()
 		For Each TC As CTicketColumn In TicketColumns
@@ -222,6 +224,9 @@ Public Class TicketSearchCriteria
 		If Me.m_bit_On_Going_Job <> 0 Then Return True
 		If Me.m_bit_RR <> 0 Then Return True
 		If Me.m_bit_Meet <> 0 Then Return True
+		If Me.m_bit_Polygon <> 0 Then Return True
+		If Me.m_bit_Premarked <> 0 Then Return True
+		If Me.m_szDepth7ft.Length > 0 Then Return True
 
 		Return b
 	End Function
@@ -448,7 +453,7 @@ Public Class TicketSearchCriteria
 		If (bTicketResponse) Then
 			sql.Append(" AND T.[ticket] = TR.[ticket] AND T.[revision] = TR.[revision]")
 			sql.AppendFormat(" AND TR.[response]='{0}'", Me.m_szResponse.Replace("'", "''"))
-			If Me.m_bLinkResponseToMember Then sql.Append(" AND TR.[member_id]=M.[member_id]")
+			If Me.m_bLinkResponseToMember AndAlso bLinkMember Then sql.Append(" AND TR.[member_id]=M.[member_id]")
 		End If
 
 		Dim UserLimit As SearchLimit = theAppData.UserSearchLimit_EFFECTIVE
