@@ -150,7 +150,7 @@ Public Class clsGetProxy
             Dim res As String
             Try
                 res = DoGetDefaultProxy(url, ProxyOptions)
-                Proxy &= IIf(Proxy.Length > 0, ";", "") & res
+                If res.Length > 0 Then Proxy &= IIf(Proxy.Length > 0, ";", "") & res
                 ResultConfigurationScript = res
             Catch ex As Exception
                 LastError = "Error while retrieving User Configuration Script settings: " & ex.Message
