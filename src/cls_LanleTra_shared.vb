@@ -350,16 +350,20 @@ Public Class CTicketArchiveMDB
         Try
             m_MEMBER_CODES.Clear()
             DS = Me.GetDataSet("SELECT * FROM Members ORDER BY code")
+            If DS Is Nothing Then Return False
             For Each DR As DataRow In DS.Tables(0).Rows
                 m_MEMBER_CODES.Add(New CMemberCode(DR))
             Next
         Catch ex As Exception
+            m_szLastError = ex.Message
+            Return False
         Finally
             If Not (DS Is Nothing) Then
                 DS.Dispose()
                 DS = Nothing
             End If
         End Try
+        Return True
     End Function
     Public Function HAVE_MEMBER(ByRef szMemberCode As String) As Boolean
         For Each CMC As CMemberCode In m_MEMBER_CODES
@@ -422,10 +426,10 @@ Public Class CTicketArchiveMDB
         End If
         Dim DT As DataTable = DS.Tables(0)
         Dim DR As DataRow = DT.Rows(0)
-        m_DateTime_Completed_MIN = DR(0)
-        m_DateTime_Completed_MAX = DR(1)
-        m_DateTime_WorkDate_MIN = DR(2)
-        m_DateTime_WorkDate_MAX = DR(3)
+        If Not (IsDBNull(DR(0))) Then m_DateTime_Completed_MIN = DR(0)
+        If Not (IsDBNull(DR(1))) Then m_DateTime_Completed_MAX = DR(1)
+        If Not (IsDBNull(DR(2))) Then m_DateTime_WorkDate_MIN = DR(2)
+        If Not (IsDBNull(DR(3))) Then m_DateTime_WorkDate_MAX = DR(3)
         DR = Nothing
         DT = Nothing
         DS.Dispose()
