@@ -614,7 +614,7 @@ Public Class Form1
 
         If m_AppData.m_szCenterName = "UTAH" Then TData.m_DT_Member_Contacts = TData.m_DS.Tables(9)
 
-        If m_AppData.m_szCenterName = "OUPS" Then TData.m_DT_Ticket_Places = TData.m_DS.Tables(10)
+        If m_AppData.m_szCenterName = "OUPS" And m_AppData.HAVE_TICKET_TABLE("Ticket_Places", "") Then TData.m_DT_Ticket_Places = TData.m_DS.Tables(10)
 
         Return TData
 
