@@ -722,7 +722,7 @@ exit_sub:
 
         key = Crypto.Password(6)
         sz = key & Crypto.f(key, True, DateTime.UtcNow.ToString & " GMT;" & m_account & ";" & m_password & ";QMcmd;zoom;" & _
-            CStr(map.Width) & ";" & CStr(map.Height) & ";" & state & ";" & county & ";" & CStr(lat) & ";" & CStr(lon) & ";" & _
+            CStr(map.Width) & ";" & CStr(map.Height) & ";" & state & ";" & county & ";" & lat.ToString(System.Globalization.CultureInfo.InvariantCulture) & ";" & lon.ToString(System.Globalization.CultureInfo.InvariantCulture) & ";" & _
             altitude)
 
         Dim client As New Net.WebClient
@@ -788,10 +788,10 @@ RETRY:
         End Try
 
         msg = msg(2).Split(",")
-        mapcoords.Top = CType(msg(0), Double)
-        mapcoords.Bottom = CType(msg(1), Double)
-        mapcoords.Left = CType(msg(2), Double)
-        mapcoords.Right = CType(msg(3), Double)
+        mapcoords.Top = Double.Parse(msg(0), System.Globalization.CultureInfo.InvariantCulture)
+        mapcoords.Bottom = Double.Parse(msg(1), System.Globalization.CultureInfo.InvariantCulture)
+        mapcoords.Left = Double.Parse(msg(2), System.Globalization.CultureInfo.InvariantCulture)
+        mapcoords.Right = Double.Parse(msg(3), System.Globalization.CultureInfo.InvariantCulture)
         mapcoords.XtoLon = mapcoords.Width / map.Width
         mapcoords.YtoLat = mapcoords.Height / map.Height
 
