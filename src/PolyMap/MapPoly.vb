@@ -143,7 +143,7 @@ Namespace PolyMap
             Next
 
             Dim myLines As MapLineSegment() = Parts.ToLineSegments(ClosePoly)
-            Dim otherLines As MapLineSegment() = Poly.Parts.ToLineSegments(False)
+            Dim otherLines As MapLineSegment() = Poly.Parts.ToLineSegments(Poly.ClosePoly)
 
             For Each myLine As MapLineSegment In myLines
                 For Each otherLine As MapLineSegment In otherLines

@@ -299,7 +299,7 @@ Public Class MapShape
     End Function
     Public Function IntersectsAt(Line As MapLineSegment) As MapPoints
         Dim mps As New MapPoints
-        For Each mls As MapLineSegment In Parts.ToLineSegments(False)
+        For Each mls As MapLineSegment In Parts.ToLineSegments(ClosePoly)
             Dim mp As MapPoint = mls.IntersectsLineAt(Line)
             If Not mp Is Nothing Then mps.Add(mp)
         Next
@@ -307,7 +307,7 @@ Public Class MapShape
     End Function
     Public Function IntersectsAt(Line As MapLine) As MapPoints
         Dim mps As New MapPoints
-        For Each mls As MapLineSegment In Parts.ToLineSegments(False)
+        For Each mls As MapLineSegment In Parts.ToLineSegments(ClosePoly)
             For Each mlsL As MapLineSegment In Line.Parts.ToLineSegments(False)
                 Dim mp As MapPoint = mls.IntersectsLineAt(mlsL)
                 If Not mp Is Nothing Then mps.Add(mp)
