@@ -76,7 +76,7 @@ Public Class FormTicketPrinterThread
 		Catch ex As Exception
 
             m_PARAM.m_AppData.m_szLastError = ex.Message & vbCrLf & vbCrLf & ex.Source & vbCrLf & vbCrLf & ex.StackTrace
-			MsgBox(m_PARAM.m_AppData.m_szLastError)
+			MsgBox(m_PARAM.m_AppData.m_szLastError, MsgBoxStyle.OkOnly Or MsgBoxStyle.MsgBoxSetForeground)
 			bResult = False
 
 		End Try
@@ -162,7 +162,7 @@ Public Class FormTicketPrinterThread
 
 			Else
 
-                MsgBox("Printing Cancelled", MsgBoxStyle.OkOnly Or MsgBoxStyle.Information)
+                MsgBox("Printing Cancelled", MsgBoxStyle.OkOnly Or MsgBoxStyle.Information Or MsgBoxStyle.MsgBoxSetForeground)
                 Exit For
 
             End If
@@ -865,7 +865,7 @@ Public Class FormTicketPrinterThread
 
             If (szT.StartsWith("ERR") = True) Then
 
-                MsgBox("Error Retrieving Map for Printing", MsgBoxStyle.Exclamation, "Printing Error")
+                MsgBox("Error Retrieving Map for Printing", MsgBoxStyle.Exclamation Or MsgBoxStyle.MsgBoxSetForeground, "Printing Error")
                 ' A map error cancels the rest of this ticket's print job, not just the map.
                 e.Cancel = True
                 e.HasMorePages = False
