@@ -46,6 +46,10 @@ Public Class FormRefreshTickets
     ''' The form closes on both success and failure.
     ''' </summary>
     Private Sub m_RefreshTicketsThread_Stopped(ByVal bSuccess As Boolean) Handles m_RefreshTicketsThread.Stopped
+        If Me.InvokeRequired Then
+            Me.BeginInvoke(New Action(Of Boolean)(AddressOf m_RefreshTicketsThread_Stopped), bSuccess)
+            Return
+        End If
         ' we are done ...
         Me.Close()
     End Sub

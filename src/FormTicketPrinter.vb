@@ -44,15 +44,27 @@ Public Class FormTicketPrinter
     End Sub
 
     Private Sub FormTicketPrinter_OnStopped(ByVal bSuccess As Boolean) Handles m_PrinterThread.Stopped
+        If Me.InvokeRequired Then
+            Me.BeginInvoke(New Action(Of Boolean)(AddressOf FormTicketPrinter_OnStopped), bSuccess)
+            Return
+        End If
         ' The form closes whether or not printing succeeded.
         Me.Close()
     End Sub
 
     Private Sub FormTicketPrinter_OnStatusUpdate(ByVal szStatus As String) Handles m_PrinterThread.StatusUpdate
+        If Me.InvokeRequired Then
+            Me.BeginInvoke(New Action(Of String)(AddressOf FormTicketPrinter_OnStatusUpdate), szStatus)
+            Return
+        End If
         labelStatus.Text = szStatus
     End Sub
 
     Private Sub FormTicketPrinter_OnProgressUpdate(ByVal nPos As Integer, ByVal nMax As Integer) Handles m_PrinterThread.ProgressUpdate
+        If Me.InvokeRequired Then
+            Me.BeginInvoke(New Action(Of Integer, Integer)(AddressOf FormTicketPrinter_OnProgressUpdate), nPos, nMax)
+            Return
+        End If
         If ProgressBar1.Visible Then ProgressBar1.Value = nPos
     End Sub
 
