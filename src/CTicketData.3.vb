@@ -443,6 +443,7 @@ Partial Public Class CTicketData
                         sText.Append(CStr(drSection.Item("new_ticket")))
                         sText.Append(vbCrLf)
                     Next
+                    sText.Append(vbCrLf)
                 End If
             End If
 

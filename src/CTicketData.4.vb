@@ -492,6 +492,7 @@ Partial Public Class CTicketData
                         sb.Append(CType(DR_Ticket_Member("new_ticket"), String))
                         sb.Append(vbCrLf)
                     Next
+                    sb.Append(vbCrLf)
                 End If
             End If
 

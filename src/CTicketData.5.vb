@@ -450,6 +450,7 @@ Partial Public Class CTicketData
                         sbWriter.Append(CType(aRow.Item("new_ticket"), String))
                         sbWriter.Append(vbCrLf)
                     Next
+                    sbWriter.Append(vbCrLf)
                 End If
             End If
 

@@ -591,6 +591,7 @@ Partial Public Class CTicketData
             sbHeader.Append(CStr(DR_Update("new_ticket")))
             sbHeader.Append(vbNewLine)
           Next
+          sbHeader.Append(vbNewLine)
         End If
       End If
 

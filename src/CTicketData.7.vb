@@ -459,6 +459,7 @@ Partial Public Class CTicketData
                     t.Append(CStr(gridRow.Item("new_ticket")))
                     t.Append(vbNewLine)
                 Next
+                t.Append(vbNewLine)
             End If
 
             If Not (m_DT_Ticket_Verifies Is Nothing) AndAlso m_DT_Ticket_Verifies.Rows.Count > 0 Then

@@ -404,6 +404,7 @@ Partial Public Class CTicketData
                         sb.Append(CStr(rowUpdates("new_ticket")))
                         sb.Append(vbCrLf)
                     Next
+                    sb.Append(vbCrLf)
                 End If
             End If
 
