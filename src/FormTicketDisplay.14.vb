@@ -38,7 +38,7 @@ Partial Public Class FormTicketDisplay
         ' check and for the search.
         Dim sGrid As String = GridList.Items.Item(GridList.SelectedIndex()).split(",")(0)
         For Each grd As String In lstGridsSelected.Items
-            If grd.StartsWith(sGrid) Then
+            If grd = sGrid Then
                 MsgBox("Grid already in list!", MsgBoxStyle.Exclamation)
                 Exit Sub
             End If
