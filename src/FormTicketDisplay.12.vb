@@ -124,8 +124,10 @@ Partial Public Class FormTicketDisplay
             If Not m_QMAP.m_JumpToLatLongPoint.Name Is Nothing Then
                 Dim p As PointF = m_QMAP.m_JumpToLatLongPoint.ToPixPointF(m_QMAP.m_MapCoords)
 
-                G.DrawLine(New Pen(Color.Red, 3), p.X, p.Y - 10, p.X, p.Y + 10)
-                G.DrawLine(New Pen(Color.Red, 3), p.X - 10, p.Y, p.X + 10, p.Y)
+                Using markPen As New Pen(Color.Red, 3)
+                    G.DrawLine(markPen, p.X, p.Y - 10, p.X, p.Y + 10)
+                    G.DrawLine(markPen, p.X - 10, p.Y, p.X + 10, p.Y)
+                End Using
             End If
         End If
         'Draw a Marker on Place Layer
@@ -133,7 +135,9 @@ Partial Public Class FormTicketDisplay
             If Not m_QMAP.m_PlacePt.Name Is Nothing Then
                 Dim ptPlace As PointF = m_QMAP.m_PlacePt.ToPixPointF(m_QMAP.m_MapCoords)
                 G.FillEllipse(m_QMAP.m_PlacePt.Brush, ptPlace.X - 4, ptPlace.Y - 4, 8, 8)
-                G.DrawString(m_QMAP.m_PlacePt.Name.Split(")")(1).Trim(), New Font("Arial", 10, FontStyle.Bold), m_QMAP.m_PlacePt.Brush, ptPlace.X, ptPlace.Y)
+                Using placeFont As New Font("Arial", 10, FontStyle.Bold)
+                    G.DrawString(m_QMAP.m_PlacePt.Name.Split(")")(1).Trim(), placeFont, m_QMAP.m_PlacePt.Brush, ptPlace.X, ptPlace.Y)
+                End Using
             End If
         End If
         'DrawA Marker on RR Markers layer
@@ -142,7 +146,9 @@ Partial Public Class FormTicketDisplay
             If Not m_QMAP.m_RRMarkerPt.Name Is Nothing Then
                 Dim ptMarker As PointF = m_QMAP.m_RRMarkerPt.ToPixPointF(m_QMAP.m_MapCoords)
                 G.FillEllipse(m_QMAP.m_RRMarkerPt.Brush, ptMarker.X - 4, ptMarker.Y - 4, 8, 8)
-                G.DrawString(m_QMAP.m_RRMarkerPt.Name.Split(")")(1).Trim(), New Font("Arial", 10, FontStyle.Bold), m_QMAP.m_RRMarkerPt.Brush, ptMarker.X, ptMarker.Y)
+                Using markerFont As New Font("Arial", 10, FontStyle.Bold)
+                    G.DrawString(m_QMAP.m_RRMarkerPt.Name.Split(")")(1).Trim(), markerFont, m_QMAP.m_RRMarkerPt.Brush, ptMarker.X, ptMarker.Y)
+                End Using
             End If
         End If
 
@@ -150,7 +156,9 @@ Partial Public Class FormTicketDisplay
             Dim ptMarker As PointF = m.ToPixPointF(m_QMAP.m_MapCoords)
             G.FillEllipse(m.Brush, ptMarker.X - 4, ptMarker.Y - 4, 8, 8)
             If CDbl(pnlAltitude.Text) < 5000 Then
-                G.DrawString(m.Name.Trim(), New Font("Arial", 10, FontStyle.Bold), m.Brush, ptMarker.X, ptMarker.Y)
+                Using markerFont As New Font("Arial", 10, FontStyle.Bold)
+                    G.DrawString(m.Name.Trim(), markerFont, m.Brush, ptMarker.X, ptMarker.Y)
+                End Using
             End If
         Next
         For Each MapLine As PolyMap.MapLine In m_QMAP.m_AllOfStreet
@@ -160,10 +168,14 @@ Partial Public Class FormTicketDisplay
             G.DrawLines(MapLine.Pen, MapLine.ToMapPoints().ToPixPointF(m_QMAP.m_MapCoords))
         Next
         For Each MapLine As PolyMap.MapLine In m_QMAP.m_Highlighted
-            G.DrawLines(New Pen(Color.Red, 3), MapLine.ToMapPoints().ToPixPointF(m_QMAP.m_MapCoords))
+            Using redPen As New Pen(Color.Red, 3)
+                G.DrawLines(redPen, MapLine.ToMapPoints().ToPixPointF(m_QMAP.m_MapCoords))
+            End Using
         Next
         For Each b As BlockLabels In m_QMAP.m_Blocks
-            G.DrawLines(New Pen(Color.Yellow, 3), b.line.ToMapPoints().ToPixPointF(m_QMAP.m_MapCoords))
+            Using yellowPen As New Pen(Color.Yellow, 3)
+                G.DrawLines(yellowPen, b.line.ToMapPoints().ToPixPointF(m_QMAP.m_MapCoords))
+            End Using
         Next
         If CDbl(pnlAltitude.Text) <= 5000 Then
             For Each b As BlockLabels In m_QMAP.m_Blocks
@@ -177,7 +189,9 @@ Partial Public Class FormTicketDisplay
         'Draw Closest Grid
         If Not m_QMAP.m_GridFound.Name Is Nothing Then
             Dim ptf() As PointF = (m_QMAP.m_GridFound.Parts.Part(0).ToPixPointF(m_QMAP.m_MapCoords))
-            G.DrawPolygon(New Pen(Color.Red, 3), ptf)
+            Using redPen As New Pen(Color.Red, 3)
+                G.DrawPolygon(redPen, ptf)
+            End Using
             If CDbl(pnlAltitude.Text) < 5000 Then
 
                 Map_DrawTextGD(m_QMAP.m_GridFound, G)
@@ -217,7 +231,9 @@ Partial Public Class FormTicketDisplay
             Next
         Next
         If Not m_QMAP.m_DistanceDraw.Parts.Part Is Nothing Then
-            G.DrawLines(New Pen(Color.Navy, 3), m_QMAP.m_DistanceDraw.ToMapPoints.ToPixPointF(m_QMAP.m_MapCoords))
+            Using navyPen As New Pen(Color.Navy, 3)
+                G.DrawLines(navyPen, m_QMAP.m_DistanceDraw.ToMapPoints.ToPixPointF(m_QMAP.m_MapCoords))
+            End Using
         End If
         If m_QMAP.m_DrawLatLong Then
             DrawLatLongLines(G)
