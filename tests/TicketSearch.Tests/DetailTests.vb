@@ -6,6 +6,7 @@ Public Class DetailTests
     <InlineData("UTAH", "MBRCDE 00000 UTAH", "555-020-0001")>
     <InlineData("USAS", " USAS ", Nothing)>
     <InlineData("JULIE", "JULIEa", Nothing)>
+    <InlineData("UNCC", "Addr:      100-180", Nothing)>
     Public Sub TicketTextFollowsTheCenterAndTheOptions(ByVal center As String, ByVal header As String, ByVal withOption As String)
         Using server As New StandIn(center)
             Using display As TicketSearch.FormTicketDisplay = StandIn.OpenTicket(StandIn.MainWindow(server.Login()), "A000000101", "00")

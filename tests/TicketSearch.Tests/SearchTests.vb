@@ -191,6 +191,21 @@ Public Class SearchTests
     End Sub
 
     <Fact>
+    Public Sub ResetAlsoClearsTheVerifiedFilterOfTheLastSearch()
+        Using server As New StandIn("UTAH")
+            Dim main As TicketSearch.Form1 = StandIn.MainWindow(server.Login())
+            Search(main, Sub(f) StandIn.Find(Of ComboBox)(f, "ComboBoxVerified").SelectedIndex = 2)
+            Dim verifiedAfterReset As Integer = -1
+            Search(main,
+                Sub(f)
+                    StandIn.Find(Of Button)(f, "btnReset").PerformClick()
+                    verifiedAfterReset = StandIn.Find(Of ComboBox)(f, "ComboBoxVerified").SelectedIndex
+                End Sub)
+            Assert.Equal(0, verifiedAfterReset)
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub ResponsePickedAfterTheMemberEnablesTheLink()
         Using server As New StandIn()
             Dim main As TicketSearch.Form1 = StandIn.MainWindow(server.Login())
