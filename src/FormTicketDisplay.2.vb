@@ -1,4 +1,0 @@
-Partial Public Class FormTicketDisplay
-    Inherits System.Windows.Forms.Form
-
-End Class
