@@ -25,24 +25,24 @@ Public Class FormGetData
         m_GetDataThread = New FormGetDataThread
         m_GetDataThread.Start(m_PARAM)
     End Sub
-    Private Sub FormInitThread_OnStarted() Handles m_GetDataThread.Started
+    Private Sub FormGetDataThread_OnStarted() Handles m_GetDataThread.Started
 
     End Sub
     ''' <summary>
     ''' m_bSuccess takes the worker's result. The form closes itself when the run ends, so read it
     ''' after closing.
     ''' </summary>
-    Private Sub FormInitThread_OnStopped(ByVal bSuccess As Boolean) Handles m_GetDataThread.Stopped
+    Private Sub FormGetDataThread_OnStopped(ByVal bSuccess As Boolean) Handles m_GetDataThread.Stopped
         If Me.InvokeRequired Then
-            Me.BeginInvoke(New Action(Of Boolean)(AddressOf FormInitThread_OnStopped), bSuccess)
+            Me.BeginInvoke(New Action(Of Boolean)(AddressOf FormGetDataThread_OnStopped), bSuccess)
             Return
         End If
         m_bSuccess = bSuccess
         Me.Close()
     End Sub
-    Private Sub FormInitThread_OnStatusUpdate(ByVal szStatus As String) Handles m_GetDataThread.StatusUpdate
+    Private Sub FormGetDataThread_OnStatusUpdate(ByVal szStatus As String) Handles m_GetDataThread.StatusUpdate
         If Me.InvokeRequired Then
-            Me.BeginInvoke(New Action(Of String)(AddressOf FormInitThread_OnStatusUpdate), szStatus)
+            Me.BeginInvoke(New Action(Of String)(AddressOf FormGetDataThread_OnStatusUpdate), szStatus)
             Return
         End If
         labelStatus.Text = szStatus
