@@ -382,10 +382,9 @@ Public Class Lanletra
             End
         End If
 
-        Dim SaveCursor As Cursor, cry As Crypto
+        Dim SaveCursor As Cursor
         SaveCursor = Cursor.Current
         Cursor.Current = Cursors.WaitCursor
-        cry = New Crypto
         Dim Response As String = ""
         Dim szPassword As String = Crypto.Password(6)
         Dim szParms As String = _

@@ -367,7 +367,6 @@ TRYAGAIN:
 
         Dim cursor_temp As Cursor = Cursor.Current
         Cursor.Current = Cursors.WaitCursor
-        Dim xml As New Crypto
 
         Dim bin() As Byte, sz As String = "", key As String
 
@@ -407,7 +406,6 @@ exit_sub:
         Dim cursor_temp As Cursor = Cursor.Current
         Cursor.Current = Cursors.WaitCursor
 
-        Dim xml As New Crypto
         Dim bin() As Byte, sz As String = "", key As String
 
         key = Crypto.Password(6)
@@ -442,7 +440,6 @@ exit_sub:
 
         Dim cursor_temp As Cursor = Cursor.Current
         Cursor.Current = Cursors.WaitCursor
-        Dim xml As New Crypto
         Dim bin() As Byte, sz As String = "", key As String
 
         key = Crypto.Password(6)
@@ -717,7 +714,6 @@ exit_sub:
         Dim cursor_temp As Cursor = Cursor.Current
         Cursor.Current = Cursors.WaitCursor
 
-        Dim xml As New Crypto
         Dim bin() As Byte, sz As String = "", key As String
 
         key = Crypto.Password(6)
