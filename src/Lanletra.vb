@@ -411,18 +411,18 @@ Public Class Lanletra
         End Try
 
         ' decompress
-        Dim gzip As Boolean = False
+        Dim deflated As Boolean = False
         Dim i As Integer
         Dim h As System.Net.WebHeaderCollection = client.ResponseHeaders
         For i = 0 To h.Count - 1
             If h.GetKey(i).ToLower() = "content-encoding" AndAlso _
                 h.Get(i).ToLower() = "deflate" Then
-                gzip = True
+                deflated = True
                 Exit For
             End If
         Next
 
-        If gzip Then
+        If deflated Then
             Dim ms As New MemoryStream(responseData)
             Dim decStream As New decompression.decompression_stream(ms)
             Dim rdr As New StreamReader(decStream)
