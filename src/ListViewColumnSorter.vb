@@ -27,8 +27,6 @@ Public Class ListViewColumnSorter
 
     Private x_Date As Date
     Private y_Date As Date
-    Private x_Int As Integer
-    Private y_Int As Integer
 
     Public Function Compare(ByVal x As Object, ByVal y As Object) As Integer Implements System.Collections.IComparer.Compare
         Dim Result As Integer
