@@ -254,7 +254,7 @@ Partial Public Class FormTicketDisplay
             ' Three flashes of 250 ms on and 250 ms off, about 1.5 seconds. The path is drawn
             ' straight on the control, so Refresh is what erases it.
             For i As Int32 = 1 To 3
-                Map.Invoke(New MethodInvoker(AddressOf DrawFlashLn))
+                Map.Invoke(New Action(Of Drawing2D.GraphicsPath, Single)(AddressOf DrawFlash), m_QMAP.m_FlashLn, 4.0F)
                 System.Threading.Thread.Sleep(250)
                 Map.Invoke(New MethodInvoker(AddressOf Map.Refresh))
                 System.Threading.Thread.Sleep(250)
@@ -265,7 +265,7 @@ Partial Public Class FormTicketDisplay
         If Not m_QMAP.m_FlashPt Is Nothing AndAlso m_QMAP.m_FlashPt.PointCount > 0 Then
             ' Points flash faster, at 100 ms on and 100 ms off, about 0.6 seconds in all.
             For i As Int32 = 1 To 3
-                Map.Invoke(New MethodInvoker(AddressOf DrawFlashPt))
+                Map.Invoke(New Action(Of Drawing2D.GraphicsPath, Single)(AddressOf DrawFlash), m_QMAP.m_FlashPt, 3.0F)
                 System.Threading.Thread.Sleep(100)
                 Map.Invoke(New MethodInvoker(AddressOf Map.Refresh))
                 System.Threading.Thread.Sleep(100)
@@ -274,18 +274,11 @@ Partial Public Class FormTicketDisplay
 
     End Sub
 
-    Private Sub DrawFlashLn()
-        Dim drawingPen As New Pen(Color.Red, 4)
+    ' Draws a flash path on the map in red; HighLight's worker hands it to the UI thread.
+    Private Sub DrawFlash(ByVal path As Drawing2D.GraphicsPath, ByVal width As Single)
+        Dim drawingPen As New Pen(Color.Red, width)
         Dim diagramGraphic As Graphics = Map.CreateGraphics
-        diagramGraphic.DrawPath(drawingPen, m_QMAP.m_FlashLn)
-        diagramGraphic.Dispose()
-        drawingPen.Dispose()
-    End Sub
-
-    Private Sub DrawFlashPt()
-        Dim drawingPen As New Pen(Color.Red, 3)
-        Dim diagramGraphic As Graphics = Map.CreateGraphics
-        diagramGraphic.DrawPath(drawingPen, m_QMAP.m_FlashPt)
+        diagramGraphic.DrawPath(drawingPen, path)
         diagramGraphic.Dispose()
         drawingPen.Dispose()
     End Sub
