@@ -250,8 +250,7 @@ Partial Public Class FormTicketDisplay
         End If
         Dim NearPoint As MapPoint = New MapPoint(near)
         Dim Buff As MapPoly = NearPoint.Buffer(0.0946969696969697, True)
-        Dim g As Graphics = Map.CreateGraphics
-        Try
+        Using g As Graphics = Map.CreateGraphics
         Using buffPen As New Pen(Color.Yellow, 1)
             g.DrawPolygon(buffPen, Buff.Parts.Part(0).ToPixPointF(m_QMAP.m_MapCoords))
         End Using
@@ -331,8 +330,6 @@ Partial Public Class FormTicketDisplay
             ' Repaints after all block labels have been queued.
             Map.Refresh()
         End If
-        Finally
-            g.Dispose()
-        End Try
+        End Using
     End Sub
 End Class
