@@ -167,16 +167,16 @@ Partial Public Class FormTicketDisplay
         For Each MapLine As PolyMap.MapLine In m_QMAP.m_AllOfCross
             G.DrawLines(MapLine.Pen, MapLine.ToMapPoints().ToPixPointF(m_QMAP.m_MapCoords))
         Next
-        For Each MapLine As PolyMap.MapLine In m_QMAP.m_Highlighted
-            Using redPen As New Pen(Color.Red, 3)
+        Using redPen As New Pen(Color.Red, 3)
+            For Each MapLine As PolyMap.MapLine In m_QMAP.m_Highlighted
                 G.DrawLines(redPen, MapLine.ToMapPoints().ToPixPointF(m_QMAP.m_MapCoords))
-            End Using
-        Next
-        For Each b As BlockLabels In m_QMAP.m_Blocks
-            Using yellowPen As New Pen(Color.Yellow, 3)
+            Next
+        End Using
+        Using yellowPen As New Pen(Color.Yellow, 3)
+            For Each b As BlockLabels In m_QMAP.m_Blocks
                 G.DrawLines(yellowPen, b.line.ToMapPoints().ToPixPointF(m_QMAP.m_MapCoords))
-            End Using
-        Next
+            Next
+        End Using
         If CDbl(pnlAltitude.Text) <= 5000 Then
             For Each b As BlockLabels In m_QMAP.m_Blocks
                 Dim px As Single = b.point.ToPixPointF(m_QMAP.m_MapCoords).X
