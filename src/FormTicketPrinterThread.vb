@@ -651,10 +651,10 @@ Public Class FormTicketPrinterThread
 		Else
 
 			Dim nAddress As Long
+            If (Long.TryParse(szAddress, nAddress) = False) Then Return False
 
             For Index As Integer = 0 To aryStreets.Count - 1
                 Dim linevals() As String = aryStreets(Index).Split(",")(0).Split(":")
-                If (Long.TryParse(szAddress, nAddress) = False) Then Return False
                 ' An address matches if it falls in either side's range, in either direction, so
                 ' ranges stored high-to-low also match. The first matching segment in sorted order
                 ' wins.
