@@ -41,15 +41,8 @@ public Class Shapefiles : inherits MapLayerBase
 			Dim ret2 As Int32
 			Dim reclen As Int32
 
-			Try
-				dr("ShapeType") = -1
-				readshape(br, ret2, reclen, dr("ShapeType"), dr("shape"), hdr.shapetype)
-
-			Catch e As Exception
-				fs.Close()
-				fsdb.Close()
-				Throw e
-			End Try
+			dr("ShapeType") = -1
+			readshape(br, ret2, reclen, dr("ShapeType"), dr("shape"), hdr.shapetype)
 
 			Call readattribs(dr, 2, brdb, dbhdr)
 
