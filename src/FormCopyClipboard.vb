@@ -129,13 +129,13 @@ Public Class FormCopyClipboard
         For Each it_Item In e_Items
             For i = 1 To it_Item.SubItems.Count
                 S_ITEM_TEXT = it_Item.SubItems(i - 1).Text
-                ' Text ending in " PM" loses that suffix only when the rest still parses as a
-                ' date. For example, "12:30 PM" gives IsDate("12:30") = True, so "12:30" is
-                ' written. Other text is left unchanged.
+                ' Text ending in " PM" is written in 24-hour form, as the Excel copy writes it,
+                ' when the rest still parses as a date. For example, "1:30 PM" is written as
+                ' "13:30:00". Other text is left unchanged.
                 If S_ITEM_TEXT.Trim.Length >= 4 Then
                     If (S_ITEM_TEXT.EndsWith(" PM") = True) Then
                         If (IsDate(S_ITEM_TEXT.Substring(0, S_ITEM_TEXT.Length - 3)) = True) Then
-                            S_ITEM_TEXT = S_ITEM_TEXT.Substring(0, S_ITEM_TEXT.Length - 3)
+                            S_ITEM_TEXT = Format(CDate(S_ITEM_TEXT), CStr(IIf(CDate(S_ITEM_TEXT).Date = Date.MinValue, "HH:mm:ss", System.Globalization.DateTimeFormatInfo.CurrentInfo.ShortDatePattern & " HH:mm:ss")))
                         End If
                     End If
                 End If

@@ -32,11 +32,14 @@ Public Class ToolsTests
             Assert.StartsWith("""Ticket""" & vbTab & """Rev""" & vbTab, lines(0))
             Assert.StartsWith("""A000000102""" & vbTab & """00""" & vbTab, lines(1))
 
+            ' An afternoon time keeps its hour in 24-hour form.
+            list.Items(1).SubItems(1).Text = "01:30 PM"
             lines = Copy(main, "RadioButtonText", False).Split({vbCrLf}, StringSplitOptions.RemoveEmptyEntries)
             Assert.Equal(5, lines.Length)
             Assert.StartsWith("Ticket      Rev", lines(0))
             Assert.StartsWith("----------  ---", lines(1))
             Assert.StartsWith("A000000101  00 ", lines(2))
+            Assert.StartsWith("A000000102  13:30:00", lines(3))
         End Using
     End Sub
 
