@@ -433,7 +433,7 @@ ContinueB:
         Dim bmbytes() As Byte
         ' Setup lock
         r2 = New Rectangle(0, 0, bmap.Width, bmap.Height)
-        bmdata = bmap.LockBits(r2, ImageLockMode.ReadOnly, bmap.PixelFormat)
+        bmdata = bmap.LockBits(r2, ImageLockMode.ReadWrite, bmap.PixelFormat)
         ptrt = bmdata.Scan0
         ' Get bytes
         bmlen = bmap.Width * bmap.Height * 4
