@@ -357,6 +357,12 @@ Namespace PolyMap
             right = ext.Right
             bottom = ext.Bottom
             top = ext.Top
+            ' The box is widened by the distance, so that the cells farther out than one ring are
+            ' tested too.
+            If distance > 0 Then
+                ext = New MapPoint(left, bottom).Buffer(distance).Extent : left = ext.Left : bottom = ext.Bottom
+                ext = New MapPoint(right, top).Buffer(distance).Extent : right = ext.Right : top = ext.Top
+            End If
 
             ' ny is the number of rows between bottom and top and nx the number of columns between
             ' left and right. Both are read as differences of grid numbers taken in the same
@@ -366,7 +372,7 @@ Namespace PolyMap
             baseMap = Get_Grid(left, bottom)
 
             ' Loops start one cell before and end one cell after the extent, so the neighbouring
-            ' ring is tested too. The distance test never reaches past that ring.
+            ' ring is tested too.
             For yr = -1 To ny + 1
                 For xr = -1 To nx + 1
                     mapi = baseMap + (yr * 86400) + xr
@@ -464,6 +470,10 @@ Namespace PolyMap
             right = ext.Right
             bottom = ext.Bottom
             top = ext.Top
+            If distance > 0 Then
+                ext = New MapPoint(left, bottom).Buffer(distance).Extent : left = ext.Left : bottom = ext.Bottom
+                ext = New MapPoint(right, top).Buffer(distance).Extent : right = ext.Right : top = ext.Top
+            End If
 
             ny = (Get_Grid(left, top) - Get_Grid(left, bottom)) / 86400
             nx = Get_Grid(right, bottom) - Get_Grid(left, bottom)

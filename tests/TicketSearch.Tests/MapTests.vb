@@ -122,6 +122,11 @@ Public Class MapTests
         Assert.InRange(-82.501, cell.Left, cell.Right)
         Assert.InRange(40.101, cell.Bottom, cell.Top)
         Assert.Equal(1 / 240, cell.Top - cell.Bottom, 4)
+        ' A mile from a street in the cell reaches the cell three rows up, past the first ring.
+        Dim street As New MapLineSegment(New MapPoint(cell.Left + 0.001, 40.101), New MapPoint(cell.Left + 0.002, 40.101))
+        Dim threeUp As MapRect = grids.Get_Grid_Polygon(grid + 3 * 86400).Extent()
+        Assert.Contains(grids.Get_Grids(street, 1.0), Function(g) g.Extent().Top = threeUp.Top AndAlso g.Extent().Left = threeUp.Left)
+        Assert.Contains(grids.Get_Gridlets(street, 2, 1.0), Function(g) g.Extent().Top = threeUp.Top AndAlso g.Extent().Left = threeUp.Left)
     End Sub
 
     <Fact>
