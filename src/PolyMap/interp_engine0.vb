@@ -255,15 +255,15 @@ Public Class interp_engine0
                     End Select
                 Else
                     Select Case relop
-                        ' The query was upper-cased in tokenize, so the value here is upper case
-                        ' while the record text is used as stored.
-                        Case ie_relop.EQ : Return sf.attrib(row, attribindx) = value
-                        Case ie_relop.GE : Return sf.attrib(row, attribindx) >= value
-                        Case ie_relop.GT : Return sf.attrib(row, attribindx) > value
-                        Case ie_relop.LE : Return sf.attrib(row, attribindx) <= value
-                        Case ie_relop.LK : Return sf.attrib(row, attribindx) Like value
-                        Case ie_relop.LT : Return sf.attrib(row, attribindx) < value
-                        Case ie_relop.NE : Return sf.attrib(row, attribindx) <> value
+                        ' The query was upper-cased in tokenize, so the record text is upper-cased too
+                        ' and the comparison ignores case.
+                        Case ie_relop.EQ : Return sf.attrib(row, attribindx).ToUpper = value
+                        Case ie_relop.GE : Return sf.attrib(row, attribindx).ToUpper >= value
+                        Case ie_relop.GT : Return sf.attrib(row, attribindx).ToUpper > value
+                        Case ie_relop.LE : Return sf.attrib(row, attribindx).ToUpper <= value
+                        Case ie_relop.LK : Return sf.attrib(row, attribindx).ToUpper Like value
+                        Case ie_relop.LT : Return sf.attrib(row, attribindx).ToUpper < value
+                        Case ie_relop.NE : Return sf.attrib(row, attribindx).ToUpper <> value
                         Case Else : Throw New Exception("un-evaluatable string relop")
                     End Select
                 End If
@@ -307,13 +307,13 @@ Public Class interp_engine0
                     End Select
                 Else
                     Select Case relop
-                        Case ie_relop.EQ : Return attribs(attribindx) = value
-                        Case ie_relop.GE : Return attribs(attribindx) >= value
-                        Case ie_relop.GT : Return attribs(attribindx) > value
-                        Case ie_relop.LE : Return attribs(attribindx) <= value
-                        Case ie_relop.LK : Return attribs(attribindx) Like value
-                        Case ie_relop.LT : Return attribs(attribindx) < value
-                        Case ie_relop.NE : Return attribs(attribindx) <> value
+                        Case ie_relop.EQ : Return attribs(attribindx).ToUpper = value
+                        Case ie_relop.GE : Return attribs(attribindx).ToUpper >= value
+                        Case ie_relop.GT : Return attribs(attribindx).ToUpper > value
+                        Case ie_relop.LE : Return attribs(attribindx).ToUpper <= value
+                        Case ie_relop.LK : Return attribs(attribindx).ToUpper Like value
+                        Case ie_relop.LT : Return attribs(attribindx).ToUpper < value
+                        Case ie_relop.NE : Return attribs(attribindx).ToUpper <> value
                         Case Else : Throw New Exception("un-evaluatable string relop")
                     End Select
                 End If

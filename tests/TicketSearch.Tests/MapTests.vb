@@ -130,6 +130,14 @@ Public Class MapTests
     End Sub
 
     <Fact>
+    Public Sub LayerQueryComparesTextWhateverItsCase()
+        Dim layer As New MapLayerStructure()
+        layer.add_attrib("NAME", 20)
+        Assert.True(New interp_engine("NAME = ""Main St""").eval(layer, {"Main St"}))
+        Assert.True(New interp_engine("NAME ~ ""Ma*""").eval(layer, {"Main St"}))
+    End Sub
+
+    <Fact>
     Public Sub OrthoImageComesFromTheServersZoomAndVgin()
         Using server As New StandIn(), display As TicketSearch.FormTicketDisplay = OpenMap(server)
             Dim map As PictureBox = StandIn.Find(Of PictureBox)(display, "Map")
