@@ -232,13 +232,13 @@ Public Class clsGetProxy
     End Function
 
     ''' <summary>
-    ''' Returns "" when there is no proxy and Proxy itself when there is one entry. Otherwise it
-    ''' returns a random entry from the ";"-separated list.
+    ''' Returns "" when there is no proxy and the entry itself when there is one. Otherwise it
+    ''' returns a random entry from the ";"-separated list, empty entries left out.
     ''' </summary>
     Public Function GetRandomProxy() As String
         If Proxy.Length = 0 Then Return ""
-        Dim sProxies() As String = Proxy.Split(";")
-        If sProxies.Length = 1 Then Return Proxy
+        Dim sProxies() As String = Proxy.Split(New Char() {";"c}, StringSplitOptions.RemoveEmptyEntries)
+        If sProxies.Length = 1 Then Return sProxies(0)
 
         Dim now As DateTime = DateTime.Now
         ' Seeded from the current millisecond, so only 1000 seeds are possible.
