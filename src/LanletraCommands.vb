@@ -531,7 +531,9 @@ RETRY:
         Catch ex As Exception
             If GeminiAsk(ex.Message) = True Then GoTo RETRY
             sz = "ERR - " & ex.Message
-            GoTo exit_sub
+            client.Dispose()
+            Cursor.Current = cursor_temp
+            Throw New Exception(sz)
         End Try
 
         'check if deflate was returned
@@ -644,7 +646,9 @@ RETRY:
             bin = client.UploadData(String.Format("http://{0}:{1}/LanletraRequest", m_web_host, m_web_port), "POST", System.Text.Encoding.ASCII.GetBytes(sz))
         Catch ex As Exception
             If GeminiAsk(ex.Message) = True Then GoTo RETRY
-            GoTo exit_sub
+            client.Dispose()
+            Cursor.Current = cursor_temp
+            Throw New Exception("ERR - " & ex.Message)
         End Try
 
         'check if deflate was returned
@@ -676,12 +680,12 @@ RETRY:
             Dim rdr As New StreamReader(decompression)
             sz = rdr.ReadToEnd()
 
-            sz = Crypto.f(sz.Substring(0, 6), False, sz.Substring(6))
             If sz.StartsWith("ERR") Then
                 client.Dispose()
                 Cursor.Current = cursor_temp
                 Throw New Exception(sz)
             End If
+            sz = Crypto.f(sz.Substring(0, 6), False, sz.Substring(6))
 
             input = New StringReader(sz)
             xml = New XmlTextReader(input)

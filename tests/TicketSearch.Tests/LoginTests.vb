@@ -30,7 +30,14 @@ Public Class LoginTests
             Dim ex As Exception = Assert.ThrowsAny(Of Exception)(
                 Function() server.Connect().GetSqlDs("SELECT [no_such_column] FROM [Tickets] WITH (NOLOCK)"))
             Assert.StartsWith("ERR", ex.Message)
+            ' The stand-in answers sqlcrypto with a compressed error reply.
+            ex = Assert.ThrowsAny(Of Exception)(Function() server.Connect().GetSqlCrypto("SELECT [ticket] FROM [Tickets]"))
+            Assert.StartsWith("ERR", ex.Message)
         End Using
+        ' A server that cannot be reached fails the same way, with the network's message.
+        Dim unreachable As New TicketSearch.Lanletra("127.0.0.1", CShort(StandIn.FreePort()), "admin", "admin")
+        Assert.StartsWith("ERR", Assert.ThrowsAny(Of Exception)(Function() unreachable.GetSqlDs("SELECT [ticket] FROM [Tickets]")).Message)
+        Assert.StartsWith("ERR", Assert.ThrowsAny(Of Exception)(Function() unreachable.GetSqlCrypto("SELECT [ticket] FROM [Tickets]")).Message)
     End Sub
 
 End Class
