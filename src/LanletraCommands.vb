@@ -824,6 +824,7 @@ esc:
         Try
             bin = client.DownloadData(String.Format("http://{0}:{1}{2}", m_web_host, m_web_port, page))
         Catch ex As Exception
+            msg = "ERR - " & ex.Message
             GoTo exit_sub
         End Try
 

@@ -38,6 +38,7 @@ Public Class LoginTests
         Dim unreachable As New TicketSearch.Lanletra("127.0.0.1", CShort(StandIn.FreePort()), "admin", "admin")
         Assert.StartsWith("ERR", Assert.ThrowsAny(Of Exception)(Function() unreachable.GetSqlDs("SELECT [ticket] FROM [Tickets]")).Message)
         Assert.StartsWith("ERR", Assert.ThrowsAny(Of Exception)(Function() unreachable.GetSqlCrypto("SELECT [ticket] FROM [Tickets]")).Message)
+        Assert.StartsWith("ERR", unreachable.GetPage("/Parsley"))
     End Sub
 
 End Class
