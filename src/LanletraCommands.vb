@@ -590,7 +590,6 @@ RETRY:
             compressStream.Close()
         End If
 
-exit_sub:
         client.Dispose()
         Cursor.Current = cursor_temp
         Return ds
@@ -702,7 +701,6 @@ RETRY:
             decompression.Close()
             compressStream.Close()
         End If
-exit_sub:
         client.Dispose()
         Cursor.Current = cursor_temp
         Return ds
